@@ -1,0 +1,6 @@
+Option Explicit On
+
+Public Class clsFormFooter
+	Public AcyName As String
+	Public AcyMdcrProv As String
+End Class
