@@ -37,6 +37,7 @@ Module basOASISPrint
 		Dim locAsmtCorrNum As String
 		Dim CorrSpec As String = Nothing
 		locAsmtCorrNum = Trim(Mid(locExportString, 310, 2))
+		CurrentCorrNum = Trim(Mid(locExportString, 3, 2))
 
 		locSpecVer = Trim(Mid(locExportString, 35, 5))
 		locEffDate = IIf(CustEffDate = Nothing, Nothing, CustEffDate)

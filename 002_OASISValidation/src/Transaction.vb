@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports OleDb
 Module Transaction
     Public ModuleName As String = "HHA"
     Public ShowErrors As Boolean = True

@@ -28,6 +28,45 @@ Partial Module basOASISValidate
 
         End If
 
+        Initialize_Common_Skips(locrec_type, OASIS_Vars, "M0175_NONE_14_DAYS")
+
+        Exit Sub
+        ' //////////////////////////////////////////////////////////////////////
+ErrHandler:     ' //////////////////////////////////////////////////////////////////////
+        MsgBox("Error in Initialize_130_Skips:  " + Err.Description)
+    End Sub
+
+    Private Sub Initialize_104_Skips(ByVal locrec_type As String, ByRef OASIS_Vars As Collection)
+        ' Form B1-1098 has M0170 where later forms have M0175, and no HIPPS or M0825 items.
+        On Error GoTo ErrHandler
+        OASIS_Vars("MASK_VERSION_CD").SkipMe = "Y"
+
+        Initialize_Common_Skips(locrec_type, OASIS_Vars, "M0170_NONE_14_DAYS")
+
+        Exit Sub
+ErrHandler:
+        MsgBox("Error in Initialize_104_Skips:  " + Err.Description)
+    End Sub
+
+    ''' <summary>
+    ''' The skip rules that forms B1-1098 to B1-0108 share. It has no handler of its own, so an
+    ''' error reaches the handler of the routine that called it.
+    ''' </summary>
+    Private Sub Initialize_Common_Skips(ByVal locrec_type As String, ByRef OASIS_Vars As Collection, ByVal locnone_14_days As String)
+        Dim i As Integer
+
+        'If the inpatient NONE_14_DAYS box (M0175, M0170 on 1.04) is 1 or blank Then skip (M0180) thru (M0190)
+        If Trim(OASIS_Vars(locnone_14_days).Data) = "1" Or Trim(OASIS_Vars(locnone_14_days).Data) = vbNullString Then
+
+            ' The range loops use each item's ExportOrder as an integer index into OASIS_Vars, so
+            ' the collection must be stored in export order with ExportOrder equal to its 1-based
+            ' position. Inserting an item out of order shifts every range. Blank or
+            ' whitespace-only answers are treated as 1 here.
+            For i = OASIS_Vars("M0180_INP_DISCHARGE_DT").ExportOrder To OASIS_Vars("M0190_14_DAY_INP2_ICD").ExportOrder
+                OASIS_Vars(i).SkipMe = "Y"
+            Next
+        End If
+
         'Disable ROC data if not required
         'If (M0032)ROC_DT_NA=1 then disable (M0032)ROC_DT
         If Trim(OASIS_Vars("M0032_ROC_DT_NA").Data) = "1" Then
@@ -54,18 +93,6 @@ Partial Module basOASISValidate
             OASIS_Vars("M0072_PHYSICIAN_ID").SkipMe = "Y"
         End If
 
-
-        'If (M0175)NONE_14_DAYS is 1 or blank Then skip (M0180) thru (M0190)
-        If Trim(OASIS_Vars("M0175_NONE_14_DAYS").Data) = "1" Or Trim(OASIS_Vars("M0175_NONE_14_DAYS").Data) = vbNullString Then
-
-            ' The range loops use each item's ExportOrder as an integer index into OASIS_Vars, so
-            ' the collection must be stored in export order with ExportOrder equal to its 1-based
-            ' position. Inserting an item out of order shifts every range. Blank or
-            ' whitespace-only answers are treated as 1 here.
-            For i = OASIS_Vars("M0180_INP_DISCHARGE_DT").ExportOrder To OASIS_Vars("M0190_14_DAY_INP2_ICD").ExportOrder
-                OASIS_Vars(i).SkipMe = "Y"
-            Next
-        End If
 
         'Disable (M0180) (INP_DISCHARGE_DT) if (M0180)INP_DSCHG_UNKNOWN=1
         'If (M0180)INP_DSCHG_UNKNOWN is 1 Then disable M0180_INP_DISCHARGE_DT
@@ -230,10 +257,6 @@ Partial Module basOASISValidate
             End If
         Next
 
-        Exit Sub
-        ' //////////////////////////////////////////////////////////////////////
-ErrHandler:     ' //////////////////////////////////////////////////////////////////////
-        MsgBox("Error in Initialize_130_Skips:  " + Err.Description)
     End Sub
 
 End Module

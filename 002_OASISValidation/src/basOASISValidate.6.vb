@@ -109,15 +109,34 @@ Partial Module basOASISValidate
         ' becomes "//" and skips the range checks.
         InfoCompletedDt = Mid$(InfoCompletedDt, 5, 2) & "/" & Mid$(InfoCompletedDt, 7, 2) & "/" & Mid$(InfoCompletedDt, 1, 4)
 
+        ' The M0090 window follows the layout version the caller passes; 1.10 and 1.20 share one.
+        Dim WindowStart As String = "09/01/2000"
+        Dim WindowAfter As String = "10/01/2003"
+        Dim WindowName As String = "1.20"
+        Select Case locversion_cd2
+            Case "01.30"
+                WindowStart = "12/16/2002"
+            Case "01.40"
+                WindowStart = "10/01/2003"
+                WindowAfter = "12/27/2007"
+            Case "01.50"
+                WindowStart = "06/21/2006"
+                WindowAfter = "01/01/2008"
+            Case "01.60"
+                WindowStart = "01/01/2008"
+                WindowAfter = "01/01/2010"
+        End Select
+        If WindowStart <> "09/01/2000" Then WindowName = Mid(locversion_cd2, 2)
+
         If Trim(InfoCompletedDt) <> "//" And IsDate(InfoCompletedDt) Then
-            ' Only the first matching rule reports. A date after 10/01/2003 on a reason 02 or 10
+            ' Only the first matching rule reports. A date after the window on a reason 02 or 10
             ' assessment gets only the reason error.
-            If CDate(InfoCompletedDt) < CDate("09/01/2000") Then
-                Build_Error_Collection("M0090_INFO_COMPLETED_DT", -1, "The M0090_INFO_COMPLETED_DT date must be on or after 09/01/2000 for a 1.20 assessment.", "FATAL", loc_OASIS_error_set)
+            If CDate(InfoCompletedDt) < CDate(WindowStart) Then
+                Build_Error_Collection("M0090_INFO_COMPLETED_DT", -1, "The M0090_INFO_COMPLETED_DT date must be on or after " & WindowStart & " for a " & WindowName & " assessment.", "FATAL", loc_OASIS_error_set)
             ElseIf CDate(InfoCompletedDt) > CDate("12/15/2002") And (asmt_reason = "02" Or asmt_reason = "10") Then
                 Build_Error_Collection("M0100_ASSMT_REASON", -1, "Assessment types 02 and 10 are no longer accepted after 12/15/2002.", "FATAL", loc_OASIS_error_set)
-            ElseIf CDate(InfoCompletedDt) >= CDate("10/01/2003") Then
-                Build_Error_Collection("M0090_INFO_COMPLETED_DT", -1, "The M0090_INFO_COMPLETED_DT date must be before 10/01/2003 for a 1.20 assessment.", "FATAL", loc_OASIS_error_set)
+            ElseIf CDate(InfoCompletedDt) >= CDate(WindowAfter) Then
+                Build_Error_Collection("M0090_INFO_COMPLETED_DT", -1, "The M0090_INFO_COMPLETED_DT date must be before " & WindowAfter & " for a " & WindowName & " assessment.", "FATAL", loc_OASIS_error_set)
             End If
         End If
 
@@ -160,8 +179,9 @@ Partial Module basOASISValidate
             Build_Error_Collection("M0100_ASSMT_REASON", -1, "The M0100 reason for assessment value is invalid", "FATAL", loc_OASIS_error_set)
         End If
 
-        ' Initialize the OASIS data specifications collection for this assessment type
-        Initialize_110_Skips(asmt_reason, OASIS_vars)
+        ' Initialize the OASIS data specifications collection for this assessment type. Forms
+        ' B1-0800 to B1-0108 share the skip pattern of B1-1202.
+        Initialize_130_Skips(asmt_reason, OASIS_vars)
 
         ' This runs as a separate pass so the M0175 flag is complete before any M0220 field is
         ' checked in the main loop. currentdate is "1" when any M0175 item other than the _NONE
@@ -371,7 +391,7 @@ Partial Module basOASISValidate
                 End If
 
                 ' The layout version is enforced only during import.
-                If InStr(OASIS_vars(intx).fieldname, "VERSION_CD2") > 0 And (Trim(ResponseVal) <> "01.10" And Trim(ResponseVal) <> "01.20") And importing Then
+                If InStr(OASIS_vars(intx).fieldname, "VERSION_CD2") > 0 And (Trim(ResponseVal) <> "01.10" And Trim(ResponseVal) <> "01.20" And Trim(ResponseVal) <> locversion_cd2) And importing Then
                     Build_Error_Collection(OASIS_vars(intx).location, intx, "The Layout Version is incorrect", "FATAL", loc_OASIS_error_set, OASIS_vars(intx).Location, OASIS_vars(intx).Form_Desc)
                 End If
 
@@ -824,7 +844,7 @@ Partial Module basOASISValidate
                             ' above.
                             If Not EditType Then
                                 ' limit one error per checklist
-                                Build_Error_Collection(OASIS_vars(intx - Len(CheckList) + 1), intx - Len(CheckList) + 1, "No options in checklist selected", "ERROR", loc_OASIS_error_set, OASIS_vars(intx - Len(CheckList) + 1).Location, OASIS_vars(intx - Len(CheckList) + 1).FieldTitle)
+                                Build_Error_Collection(OASIS_vars(intx - Len(CheckList) + 1).location, intx - Len(CheckList) + 1, "No options in checklist selected", "ERROR", loc_OASIS_error_set, OASIS_vars(intx - Len(CheckList) + 1).Location, OASIS_vars(intx - Len(CheckList) + 1).FieldTitle)
                             End If
                         Else
                             ' Verify that the fields checklist conforms to the skip pattern.
@@ -837,7 +857,7 @@ Partial Module basOASISValidate
                                     tmpstring = CheckList
                                     Mid(tmpstring, intx2, 1) = "0"
                                     If InStr(tmpstring, "1") > 0 Then
-                                        Build_Error_Collection(OASIS_vars(intx - Len(CheckList) + intx2), intx - Len(CheckList) + intx2, "Value is checked so all other values in checklist should be cleared but are not", "FATAL", loc_OASIS_error_set, OASIS_vars(intx).Location, OASIS_vars(intx).Form_Desc)
+                                        Build_Error_Collection(OASIS_vars(intx - Len(CheckList) + intx2).location, intx - Len(CheckList) + intx2, "Value is checked so all other values in checklist should be cleared but are not", "FATAL", loc_OASIS_error_set, OASIS_vars(intx).Location, OASIS_vars(intx).Form_Desc)
                                         ' can have subsequent checklist values that are not correct
                                     End If
                                 End If

@@ -38,7 +38,7 @@ Public Class clsEasyValidate
             ' Sets the instance-wide flag before delegating, and the flag keeps this value for
             ' later calls on the same instance.
             IgnoreExtraData = Ignore_Extra_Data
-            ErrorCheck_Oasis_File_To_File(Input_Data_File, ICD9mdbpath, DictionaryPath, ExcludeM0160, error_count, OutputPathAndFile)
+            Return ErrorCheck_Oasis_File_To_File(Input_Data_File, ICD9mdbpath, DictionaryPath, ExcludeM0160, error_count, OutputPathAndFile)
 
         End Function
 
@@ -280,7 +280,7 @@ ErrorHandler:
             ' Sets the instance-wide flag before delegating, and the flag keeps this value for
             ' later calls on the same instance.
             IgnoreExtraData = ignore_extra_data
-            ErrorCheck_Oasis_File(Input_Data_File, ICD9mdbpath, DictionaryPath, ExcludeM0160, error_count, error_description, error_StrDup, error_type, error_file_line_number)
+            Return ErrorCheck_Oasis_File(Input_Data_File, ICD9mdbpath, DictionaryPath, ExcludeM0160, error_count, error_description, error_StrDup, error_type, error_file_line_number)
 
         End Function
 
@@ -485,7 +485,7 @@ ErrorHandler:
             ' Sets the instance-wide flag before delegating, and the flag keeps this value for
             ' later calls on the same instance.
             IgnoreExtraData = ignore_extra_data
-            ErrorCheck_Oasis(OASISDataString, icd9mdbpath, DictionaryPath, ExcludeM0160, error_count, error_description, error_StrDup, error_type)
+            Return ErrorCheck_Oasis(OASISDataString, icd9mdbpath, DictionaryPath, ExcludeM0160, error_count, error_description, error_StrDup, error_type)
         End Function
 
         Public Function ErrorCheck_Oasis(ByVal OASISDataString As String, _
@@ -650,7 +650,7 @@ ErrorHandler:
             ' Sets the instance-wide flag before delegating, and the flag keeps this value for
             ' later calls on the same instance.
             IgnoreExtraData = ignore_extra_data
-            ErrorCheck_Oasis_To_File(OASISDataString, icd9mdbpath, DictionaryPath, ExcludeM0160, error_count, OutputPathandFile)
+            Return ErrorCheck_Oasis_To_File(OASISDataString, icd9mdbpath, DictionaryPath, ExcludeM0160, error_count, OutputPathandFile)
         End Function
 
         Public Function ErrorCheck_Oasis_To_File(ByVal OASISDataString As String, _
