@@ -3,7 +3,7 @@
 # a message box fails instead of waiting) and the printing tests (under Xvfb).
 set -u
 cd "$(dirname "$0")"
-dotnet build OASIS.slnx -nologo -v q || exit 1
+dotnet build OASIS.slnx -nologo -v q -clp:ErrorsOnly || exit 1
 runner=~/.nuget/packages/xunit.runner.console/2.9.3/tools/net452/xunit.console.exe
 export MONO_IOMAP=all
 log=$(mktemp)

@@ -39,27 +39,21 @@ Public Class RecordTests
     End Sub
 
     ' The 1.04 checker and the 1.10/1.20 checker are separate routines; each is shown the same kinds
-    ' of mistake.
+    ' of mistake. The 1.04 form has M0170 where the later forms have M0175.
     <Fact>
-    Public Sub Checker104CatchesMistakes()
-        Dim record As String = Rec("104")
-        AssertFinding(Check(Patch(record, "M0030_START_CARE_DT", "")), "ERROR: M0030_START_CARE_DT - The value should not be blank")
-        AssertFinding(Check(Patch(record, "M0069_PAT_GENDER", "3")), "FATAL: M0069_PAT_GENDER - The value '3' is not allowed")
-        AssertFinding(Check(Patch(record, "M0066_PAT_BIRTH_DT", "19301345")), "ERROR: M0066_PAT_BIRTH_DT - Invalid Date (13/45/1930)")
-        AssertFinding(Check(Patch(record, "M0170_DC_HOSP", "1")), "FATAL: M0170_NONE_14_DAYS - Value is checked so all other values in checklist should be cleared")
-        AssertFinding(Check(Patch(record, "M0250_THH_NONE_ABOVE", "0")), "ERROR: M0250_THH_IV_INFUSION - No options in the checklist were selected")
-        AssertFinding(Check(Patch(record, "M0090_INFO_COMPLETED_DT", "20001001")), "FATAL: M0090_INFO_COMPLETED_DT - The M0090_INFO_COMPLETED_DT date must be prior to 10/01/2000")
-    End Sub
-
-    <Fact>
-    Public Sub Checker110CatchesMistakes()
-        Dim record As String = Rec("120")
-        AssertFinding(Check(Patch(record, "M0030_START_CARE_DT", "")), "ERROR: M0030_START_CARE_DT - The value should not be blank")
-        AssertFinding(Check(Patch(record, "M0069_PAT_GENDER", "3")), "FATAL: M0069_PAT_GENDER - The value '3' is not allowed")
-        AssertFinding(Check(Patch(record, "M0066_PAT_BIRTH_DT", "19301345")), "ERROR: M0066_PAT_BIRTH_DT - Invalid Date (13/45/1930)")
-        AssertFinding(Check(Patch(record, "M0175_DC_HOSP", "1")), "FATAL: M0175_NONE_14_DAYS - Value is checked so all other values in checklist should be cleared")
-        AssertFinding(Check(Patch(record, "M0250_THH_NONE_ABOVE", "0")), "ERROR: M0250_THH_IV_INFUSION - No options in checklist selected")
-        AssertFinding(Check(Patch(record, "M0090_INFO_COMPLETED_DT", "20000831")), "FATAL: M0090_INFO_COMPLETED_DT - The M0090_INFO_COMPLETED_DT date must be on or after 09/01/2000 for a 1.20 assessment.")
+    Public Sub Checkers104And110CatchMistakes()
+        Dim cases(,) As String = { _
+            {"104", "M0170", "No options in the checklist were selected", "20001001", "date must be prior to 10/01/2000 for a 1.04 assessment."}, _
+            {"120", "M0175", "No options in checklist selected", "20000831", "date must be on or after 09/01/2000 for a 1.20 assessment."}}
+        For i As Integer = 0 To 1
+            Dim record As String = Rec(cases(i, 0))
+            AssertFinding(Check(Patch(record, "M0030_START_CARE_DT", "")), "ERROR: M0030_START_CARE_DT - The value should not be blank")
+            AssertFinding(Check(Patch(record, "M0069_PAT_GENDER", "3")), "FATAL: M0069_PAT_GENDER - The value '3' is not allowed")
+            AssertFinding(Check(Patch(record, "M0066_PAT_BIRTH_DT", "19301345")), "ERROR: M0066_PAT_BIRTH_DT - Invalid Date (13/45/1930)")
+            AssertFinding(Check(Patch(record, cases(i, 1) & "_DC_HOSP", "1")), "FATAL: " & cases(i, 1) & "_NONE_14_DAYS - Value is checked so all other values in checklist should be cleared")
+            AssertFinding(Check(Patch(record, "M0250_THH_NONE_ABOVE", "0")), "ERROR: M0250_THH_IV_INFUSION - " & cases(i, 2))
+            AssertFinding(Check(Patch(record, "M0090_INFO_COMPLETED_DT", cases(i, 3))), "FATAL: M0090_INFO_COMPLETED_DT - The M0090_INFO_COMPLETED_DT " & cases(i, 4))
+        Next
     End Sub
 
     ' Layouts 1.30 to 1.60 run the 1.10/1.20 checks with their own M0090 window and the
