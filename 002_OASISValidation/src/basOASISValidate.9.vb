@@ -15,6 +15,7 @@ Partial Module basOASISValidate
         Dim flagpair As Boolean
         Dim CheckList As String = Nothing
         Dim CheckClear As String
+        Dim AllowedValues As String
         Dim holddates As New Collection
         Dim rstmp As DataSet = Nothing
         Dim endchars() As String = {"DATA_END", "%", "CRG_RTN", vbCr, "LN_FD", vbLf}
@@ -107,9 +108,9 @@ Partial Module basOASISValidate
                     Build_Error_Collection(thisField.Location, x, "The value is not alphanumeric (" & datastring & ")", "ERROR", loc_OASIS_error_set, thisField.Location, thisField.Form_Desc)
                 End If
                 ' A list "1;" also allows "0", so a checkbox may be left unchecked.
-                CheckClear = IIf(Trim(thisField.FieldValue) = "1;", "0;1;", UCase(Trim(thisField.FieldValue)))
-                If Len(CheckClear) > 0 And InStr(CheckClear, "IN") <= 0 Then
-                    If InStr(";" & CheckClear & ";", ";" & datastring & ";") <= 0 Then
+                AllowedValues = IIf(Trim(thisField.FieldValue) = "1;", "0;1;", UCase(Trim(thisField.FieldValue)))
+                If Len(AllowedValues) > 0 And InStr(AllowedValues, "IN") <= 0 Then
+                    If InStr(";" & AllowedValues & ";", ";" & datastring & ";") <= 0 Then
                         Build_Error_Collection(thisField.Location, x, "The value '" & datastring & "' is not allowed", "FATAL", loc_OASIS_error_set, thisField.Location, thisField.Form_Desc)
                     End If
                 End If
