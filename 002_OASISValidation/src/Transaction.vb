@@ -143,6 +143,10 @@ Module Transaction
                 Case "VIEWS"
                     locsql = "select max(report_page_number)as max_page_num from views where " & locwhere & " "
 
+                Case "ICD9DIAG"
+                    locsql = "select * from icd9diag where code = ?"
+                    locparam = True
+
                 Case "CSVARS"
                     locsql = "select v.fieldname, fieldtitle, memotitle, verttitle, title, has_met_not_met, has_summary, transfer_to_element from master m, views v where m.fieldname = v.fieldname and " & locwhere & " order by v.order"
 

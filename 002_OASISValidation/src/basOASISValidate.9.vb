@@ -132,7 +132,7 @@ Partial Module basOASISValidate
                     If Not (datastring Like " ###" Or datastring Like " ###.#" Or datastring Like " ###.##") Then
                         Build_Error_Collection(thisField.Location, x, "The ICD9 code must be a space, three digits, a decimal point and up to two digits (" & datastring & ")", "ERROR", loc_OASIS_error_set, thisField.Location, thisField.Form_Desc)
                     ElseIf icd9mdbcheck Then
-                        rstmp = OpenRecordset("select * from icd9diag where code = '" & Replace(Trim(Replace(datastring, ".", "")), "'", "''") & "'", ICD9Conn)
+                        rstmp = GetRecordSetsWithWhere("ICD9DIAG", Trim(Replace(datastring, ".", "")), ICD9Conn)
                         If rstmp.Tables("BASE").Rows.Count = 0 Then
                             Build_Error_Collection(thisField.Location, x, datastring & " is not a valid ICD-9-CM diagnosis code", "WARNING", loc_OASIS_error_set, thisField.Location, thisField.Form_Desc)
                         End If
