@@ -3,7 +3,6 @@ Partial Module basOASISValidate
         ' A name that is not in the collection raises an error. Flags already set stay set, later
         ' rules are not applied, and the sub returns normally after the message box.
         On Error GoTo ErrHandler
-        Dim i As Integer
         ' Set for every record type, before any answer is checked.
         OASIS_Vars("MASK_VERSION_CD").SkipMe = "Y"
 

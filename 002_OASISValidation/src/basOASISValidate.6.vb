@@ -109,13 +109,14 @@ Partial Module basOASISValidate
         ' becomes "//" and skips the range checks.
         InfoCompletedDt = Mid$(InfoCompletedDt, 5, 2) & "/" & Mid$(InfoCompletedDt, 7, 2) & "/" & Mid$(InfoCompletedDt, 1, 4)
 
-        ' The M0090 window follows the layout version the caller passes; 1.10 and 1.20 share one.
-        Dim WindowStart As String = "09/01/2000"
-        Dim WindowAfter As String = "10/01/2003"
-        Dim WindowName As String = "1.20"
+        ' The M0090 window follows the layout version the caller passes.
+        Dim WindowStart As String
+        Dim WindowAfter As String
+        Dim WindowName As String = Mid(locversion_cd2, 2)
         Select Case locversion_cd2
             Case "01.30"
                 WindowStart = "12/16/2002"
+                WindowAfter = "10/01/2003"
             Case "01.40"
                 WindowStart = "10/01/2003"
                 WindowAfter = "12/27/2007"
@@ -125,8 +126,12 @@ Partial Module basOASISValidate
             Case "01.60"
                 WindowStart = "01/01/2008"
                 WindowAfter = "01/01/2010"
+            Case Else
+                ' 1.10 and 1.20 share one window.
+                WindowStart = "09/01/2000"
+                WindowAfter = "10/01/2003"
+                WindowName = "1.20"
         End Select
-        If WindowStart <> "09/01/2000" Then WindowName = Mid(locversion_cd2, 2)
 
         If Trim(InfoCompletedDt) <> "//" And IsDate(InfoCompletedDt) Then
             ' Only the first matching rule reports. A date after the window on a reason 02 or 10
