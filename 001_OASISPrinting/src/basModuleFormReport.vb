@@ -86,6 +86,7 @@ Module basModuleFormReport
                          " ORDER BY screenlevel_xwalktest.order,views.order;"
 
                 Dim m_rs_base As DataSet = Transaction.OpenRecordset(locsql, ModuleDictConn)
+                cnt = 0
 
                 For rowindex = 0 To m_rs_base.Tables("BASE").Rows.Count - 1
 
@@ -211,8 +212,8 @@ Module basModuleFormReport
                     m_rs.Dispose()
                     row = Nothing
 
-                    ' cnt is raised after this, so the first row reports 0. The Double result is
-                    ' rounded into an Integer, for example 3 of 8 rows gives 38.
+                    ' cnt is raised after this, so the first row of each pass reports 0. The
+                    ' Double result is rounded into an Integer, for example 3 of 8 rows gives 38.
                     percent_complete = cnt / m_rs_base.Tables("BASE").Rows.Count * 100
                     worker.ReportProgress(percent_complete)
 

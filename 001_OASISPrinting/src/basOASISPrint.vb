@@ -83,6 +83,7 @@ Module basOASISPrint
 							OLocAgencyId, OPatientId, _
 							locSpecVer, locEffDate, locClaimKey)
 		ReportForm = Nothing
+		PrintOASISReport = True
 
 	End Function
 

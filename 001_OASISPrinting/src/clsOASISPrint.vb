@@ -11,7 +11,7 @@ Public Class clsOASISPrint
 		CustAgencyName = iCustAgencyName
 		CustAgencyID = iCustAgencyID
 
-		PrintOASISReport(iExportDataString)
+		GenerateOASISReport = PrintOASISReport(iExportDataString)
 	End Function
 
 	Public Function GenerateOASISReportWithICD9Abbrev(ByVal iExportDataString As String, ByVal iModuleDataConn As String, ByVal iModuleDictConn As String, ByVal iIs508 As Boolean, ByVal iReportPath As String, ByVal iModuleICD9Conn As String) As Boolean
@@ -26,7 +26,7 @@ Public Class clsOASISPrint
 		CustAgencyName = iCustAgencyName
 		CustAgencyID = iCustAgencyID
 
-		PrintOASISReport(iExportDataString)
+		GenerateOASISReportWithICD9Abbrev = PrintOASISReport(iExportDataString)
 	End Function
 
 	Public iCustEffDate As String			' for printing: Effective Date

@@ -275,7 +275,7 @@ err_rpt:
         Exit Sub
 
 err_printreport:
-        ' Any print error is ignored and the user gets no message.
+        MsgBox("Error in Print:  " & Err.Description)
         Resume Next
 
     End Sub

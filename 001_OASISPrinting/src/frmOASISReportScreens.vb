@@ -172,6 +172,13 @@ SortError:
             End If
         Catch es As Exception
             MessageBox.Show(es.ToString)
+            If Not BackgroundWorker1.IsBusy Then
+                ButtonClose.Enabled = True
+                ButtonViewReport.Text = IIf(Is508, "Sa&ve Report", "&View Report")
+                btnSelectAll.Enabled = True
+                btnClearAll.Enabled = True
+                List1.Enabled = True
+            End If
         End Try
         Windows.Forms.Cursor.Current = Cursors.Default
 
@@ -222,13 +229,15 @@ SortError:
     End Sub
 
     ''' <summary>
-    ''' Runs on the UI thread after a finish, a cancel or an error. If DoWork threw, reading
-    ''' e.Result here rethrows that error.
+    ''' Runs on the UI thread after a finish, a cancel or an error. If DoWork threw, the error is
+    ''' shown instead of a report.
     ''' </summary>
     Private Sub BackgroundWorker1_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
         ' It returns here from a cancel
         If e.Cancelled = True Then
             MsgBox("The report was cancelled.", MsgBoxStyle.Information)
+        ElseIf e.Error IsNot Nothing Then
+            MsgBox(e.Error.Message)
         Else
             Dim rpt As New ar3FormReport
             Dim viewer As New frmAR3Viewer

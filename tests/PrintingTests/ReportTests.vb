@@ -53,14 +53,23 @@ Public Class ReportTests
 
     <Fact>
     Public Sub TheViewerShowsTheHeaderTheChosenScreensAndTheFooter()
-        Dim docs As New List(Of Document)
+        Dim docs As New List(Of Document), progress As New List(Of Integer)
         Dim keep As Action(Of frmAR3Viewer) = Sub(v)
                                                   docs.Add(v.Viewer1.Document)
                                                   v.Close()
                                               End Sub
-        Run(Rec(), View(Sub(d) d.List1.SetSelected(2, True), keep).Concat(
+        ' Agency and patient items walk the dictionary in passes of their own before the screens.
+        Run(Rec(), View(Sub(d)
+                            d.CheckBox1.Checked = True
+                            d.CheckBox2.Checked = True
+                            ' The bar takes any value, so each percentage reported reaches the list.
+                            d.ToolStripProgressBar1.Maximum = Integer.MaxValue
+                            AddHandler d.BackgroundWorker1.ProgressChanged, Sub(w, e) progress.Add(e.ProgressPercentage)
+                            d.List1.SetSelected(2, True)
+                        End Sub, keep).Concat(
                    View(Sub(d) d.btnSelectAll.PerformClick(), keep)).Concat(
                    View(Sub(d) d.btnClearAll.PerformClick(), keep)).Concat({CloseDialog}).ToArray())
+        Assert.InRange(progress.Max(), 1, 100)
         Assert.Equal({Screens(0), Screens(2)}, Headings(docs(0)))
         Assert.Equal(Screens, Headings(docs(1)))
         Assert.Empty(Headings(docs(2)))
