@@ -41,10 +41,9 @@ Partial Module basOASISValidate
                 ' A truncated field skips all of the default handling below.
                 OASISVars(i).Data = Mid(tempstring, 1, 350)
             Else
-                ' This tests the field's current Data, not the text just read, against a run of
-                ' asterisks as long as the field. When it matches, the field is given a default
-                ' instead of the new text.
-                If OASISVars(i).Data = StrDup(OASISVars(i).HHAlen, "*") Then
+                ' A field read as a run of asterisks as long as the field is given a default
+                ' instead of the text.
+                If tempstring = StrDup(OASISVars(i).HHAlen, "*") Then
                     If InStr(OASISVars.Item(i).Location, "_UK") > 0 Then
                         If InStr(OASISVars.Item(i).Location, "SSN") > 0 Or _
                             InStr(OASISVars.Item(i).Location, "PHYSICIAN") > 0 Then

@@ -221,9 +221,8 @@ ErrorHandler:
                                             If (DateDiff("d", start_date, locRS.Tables("BASE").Rows.Item(locCounter + 1).Item("m0090_info_completed_dt") & Nothing) + 1) > (locLosDays - 4) _
                                             And (DateDiff("d", start_date, locRS.Tables("BASE").Rows.Item(locCounter + 1).Item("m0090_info_completed_dt") & Nothing) + 1) < (locLosDays) Then
                                                 ' A 04 completed in the same window right after a
-                                                ' counted 03 is treated as part of it; advancing the
-                                                ' loop variable skips that row.
-                                                locCounter = locCounter + 1
+                                                ' counted 03 is treated as part of it; locMatch
+                                                ' leaves that row uncounted.
                                                 locMatch = True
                                             End If
                                         End If
@@ -265,7 +264,7 @@ ErrorHandler:
 
 ErrorHandler:
         MsgBox("Error in get_assessment_number:  " & Err.Description)
-        locRS.Dispose()
+        If locRS IsNot Nothing Then locRS.Dispose()
 
     End Function
 

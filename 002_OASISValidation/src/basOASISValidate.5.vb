@@ -978,13 +978,13 @@ nextfield:
             End If
 
             'NAME, DOB & GENDER CHECK - IS A PATIENT WITH THE SAME CHARACTERISTICS ALREADY ENTERED
-            rsOASIS = Transaction.OpenRecordset("select * from residents where m0040_pat_fname=" & IIf(Trim(OASIS_vars("M0040_PAT_FNAME").Data) = vbNullString, "Null", "'" & Replace(Trim(OASIS_vars("M0040_PAT_FNAME").Data), "'", "''") & "'") & " and m0066_pat_birth_dt='" & Replace(Trim(holddobdt), "'", "''") & "' and m0040_pat_lname='" & Replace(Trim(OASIS_vars("M0040_PAT_LNAME").Data), "'", "''") & "' and m0069_pat_gender='" & Replace(Trim(OASIS_vars("M0069_PAT_GENDER").Data), "'", "''") & "' and fu_resid <> '" & Replace(currentpatient, "'", "''") & "'", ModuleDataConn)
+            rsOASIS = Transaction.OpenRecordset("select * from residents where m0040_pat_fname" & IIf(Trim(OASIS_vars("M0040_PAT_FNAME").Data) = vbNullString, " is Null", "='" & Replace(Trim(OASIS_vars("M0040_PAT_FNAME").Data), "'", "''") & "'") & " and m0066_pat_birth_dt='" & Replace(Trim(holddobdt), "'", "''") & "' and m0040_pat_lname='" & Replace(Trim(OASIS_vars("M0040_PAT_LNAME").Data), "'", "''") & "' and m0069_pat_gender='" & Replace(Trim(OASIS_vars("M0069_PAT_GENDER").Data), "'", "''") & "' and fu_resid <> '" & Replace(currentpatient, "'", "''") & "'", ModuleDataConn)
             If rsOASIS.Tables("BASE").Rows.Count > 0 Then
                 Build_Error_Collection("DUPLICATE", -1, "The patient identification fields (first name, last name, gender, DOB) have already been assigned to another patient", "ERROR", loc_OASIS_error_set)
             End If
             rsOASIS.Dispose()
 
-            rsOASIS = Transaction.OpenRecordset("select * from hha where m0040_pat_fname=" & IIf(Trim(OASIS_vars("M0040_PAT_FNAME").Data) = vbNullString, "Null", "'" & Replace(Trim(OASIS_vars("M0040_PAT_FNAME").Data), "'", "''") & "'") & " and m0066_pat_birth_dt='" & Replace(Trim(holddobdt), "'", "''") & "' and m0040_pat_lname='" & Replace(Trim(OASIS_vars("M0040_PAT_LNAME").Data), "'", "''") & "' and m0069_pat_gender='" & Replace(Trim(OASIS_vars("M0069_PAT_GENDER").Data), "'", "''") & "' and fu_resid <> '" & Replace(currentpatient, "'", "''") & "'", ModuleDataConn)
+            rsOASIS = Transaction.OpenRecordset("select * from hha where m0040_pat_fname" & IIf(Trim(OASIS_vars("M0040_PAT_FNAME").Data) = vbNullString, " is Null", "='" & Replace(Trim(OASIS_vars("M0040_PAT_FNAME").Data), "'", "''") & "'") & " and m0066_pat_birth_dt='" & Replace(Trim(holddobdt), "'", "''") & "' and m0040_pat_lname='" & Replace(Trim(OASIS_vars("M0040_PAT_LNAME").Data), "'", "''") & "' and m0069_pat_gender='" & Replace(Trim(OASIS_vars("M0069_PAT_GENDER").Data), "'", "''") & "' and fu_resid <> '" & Replace(currentpatient, "'", "''") & "'", ModuleDataConn)
             If rsOASIS.Tables("BASE").Rows.Count > 0 Then
                 Build_Error_Collection("DUPLICATE", -1, "The patient identification fields (first name, last name, gender, DOB) have already been assigned to another patient", "ERROR", loc_OASIS_error_set)
             End If
@@ -1002,7 +1002,7 @@ Err_Routine:
 
         MsgBox("An error occurred in Errorcheck_104_OASIS.  Please see your system administrator." & Chr(13) & Chr(13) & "Error is:  " & Err.Description, MsgBoxStyle.Critical)
         Build_Error_Collection("FATAL", -1, "An error occurred in Errorcheck_104_OASIS.", "FATAL", loc_OASIS_error_set)
-        rsOASIS.Dispose()
+        If rsOASIS IsNot Nothing Then rsOASIS.Dispose()
 
     End Sub
 

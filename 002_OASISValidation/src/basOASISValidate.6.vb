@@ -1040,13 +1040,13 @@ Partial Module basOASISValidate
 
             ' locdob is the MM/DD/YYYY value built in the loop, with a missing birth month or day
             ' already set to 01.
-            rsresident = OpenRecordset("select * from residents where m0040_pat_fname=" & IIf(Trim(OASIS_vars("M0040_PAT_FNAME").Data) = Nothing, "Null", "'" & Replace(Trim(OASIS_vars("M0040_PAT_FNAME").Data), "'", "''") & "'") & " and m0066_pat_birth_dt='" & Replace(Trim(locdob), "'", "''") & "' and m0040_pat_lname='" & Replace(Trim(OASIS_vars("M0040_PAT_LNAME").Data), "'", "''") & "' and m0069_pat_gender='" & Replace(Trim(OASIS_vars("M0069_PAT_GENDER").Data), "'", "''") & "' and fu_resid <> '" & Replace(currentpatient, "'", "''") & "'", ModuleDataConn)
+            rsresident = OpenRecordset("select * from residents where m0040_pat_fname" & IIf(Trim(OASIS_vars("M0040_PAT_FNAME").Data) = Nothing, " is Null", "='" & Replace(Trim(OASIS_vars("M0040_PAT_FNAME").Data), "'", "''") & "'") & " and m0066_pat_birth_dt='" & Replace(Trim(locdob), "'", "''") & "' and m0040_pat_lname='" & Replace(Trim(OASIS_vars("M0040_PAT_LNAME").Data), "'", "''") & "' and m0069_pat_gender='" & Replace(Trim(OASIS_vars("M0069_PAT_GENDER").Data), "'", "''") & "' and fu_resid <> '" & Replace(currentpatient, "'", "''") & "'", ModuleDataConn)
             If rsresident.Tables("BASE").Rows.Count > 0 Then
                 Build_Error_Collection("DUPLICATE", -1, "The patient identification fields (first name, last name, gender, DOB) have already been assigned to another patient", "ERROR", loc_OASIS_error_set)
             End If
             rsresident.Dispose()
 
-            rsresident = OpenRecordset("select * from hha where m0040_pat_fname=" & IIf(Trim(OASIS_vars("M0040_PAT_FNAME").Data) = Nothing, "Null", "'" & Replace(Trim(OASIS_vars("M0040_PAT_FNAME").Data), "'", "''") & "'") & " and m0066_pat_birth_dt='" & Replace(Trim(locdob), "'", "''") & "' and m0040_pat_lname='" & Replace(Trim(OASIS_vars("M0040_PAT_LNAME").Data), "'", "''") & "' and m0069_pat_gender='" & Replace(Trim(OASIS_vars("M0069_PAT_GENDER").Data), "'", "''") & "' and fu_resid <> '" & Replace(currentpatient, "'", "''") & "'", ModuleDataConn)
+            rsresident = OpenRecordset("select * from hha where m0040_pat_fname" & IIf(Trim(OASIS_vars("M0040_PAT_FNAME").Data) = Nothing, " is Null", "='" & Replace(Trim(OASIS_vars("M0040_PAT_FNAME").Data), "'", "''") & "'") & " and m0066_pat_birth_dt='" & Replace(Trim(locdob), "'", "''") & "' and m0040_pat_lname='" & Replace(Trim(OASIS_vars("M0040_PAT_LNAME").Data), "'", "''") & "' and m0069_pat_gender='" & Replace(Trim(OASIS_vars("M0069_PAT_GENDER").Data), "'", "''") & "' and fu_resid <> '" & Replace(currentpatient, "'", "''") & "'", ModuleDataConn)
             If rsresident.Tables("BASE").Rows.Count > 0 Then
                 Build_Error_Collection("DUPLICATE", -1, "The patient identification fields (first name, last name, gender, DOB) have already been assigned to another patient", "ERROR", loc_OASIS_error_set)
             End If

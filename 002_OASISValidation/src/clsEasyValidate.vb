@@ -233,7 +233,7 @@ Public Class clsEasyValidate
                     ' WriteLine from the VB file functions writes each string inside double
                     ' quotes, so the report lines appear quoted, and an empty string appears as
                     ' "". Str returns " 12" for 12, and Trim drops that leading space.
-                    WriteLine(OASIS_OUTPUT_FILENUM, "Errors found at line " & Trim(Str(LineCount)) & " in file " & Trim(OutputPathAndFile))
+                    WriteLine(OASIS_OUTPUT_FILENUM, "Errors found at line " & Trim(Str(LineCount)) & " in file " & Trim(Input_Data_File))
                     WriteLine(OASIS_OUTPUT_FILENUM, "")
                     ' Each collection item is read late-bound and must expose errorstring. The
                     ' array-filling entry points also read errorvarname and errortype.
@@ -242,7 +242,7 @@ Public Class clsEasyValidate
                     Next i
                     WriteLine(OASIS_OUTPUT_FILENUM, "")
                 Else
-                    WriteLine(OASIS_OUTPUT_FILENUM, "No errors found at line " & Trim(Str(LineCount)) & " in file " & Trim(OutputPathAndFile))
+                    WriteLine(OASIS_OUTPUT_FILENUM, "No errors found at line " & Trim(Str(LineCount)) & " in file " & Trim(Input_Data_File))
                     WriteLine(OASIS_OUTPUT_FILENUM, "")
                 End If
                 ' Adds up the errors across all lines for the total written at the end.
@@ -260,7 +260,9 @@ Public Class clsEasyValidate
 
 ErrorHandler:
                 ' Any runtime error in the body lands here. error_count keeps the errors counted
-                ' for the lines already processed.
+                ' for the lines already processed, and the files opened are closed.
+                FileClose(OASIS_INPUT_FILENUM)
+                If OASIS_OUTPUT_FILENUM > 0 Then FileClose(OASIS_OUTPUT_FILENUM)
                 Return False
 
         End Function
@@ -466,7 +468,8 @@ ErrorHandler:
 
 ErrorHandler:
             ' Any runtime error in the body lands here. The arrays and error_count keep what was
-            ' added for the lines already processed.
+            ' added for the lines already processed, and the input file is closed.
+            FileClose(OASIS_INPUT_FILENUM)
             Return False
 
         End Function
@@ -622,6 +625,7 @@ ErrorHandler:
                 ReDim Preserve error_type(i)
                 error_type(i) = errorcollection_104.Item(i).errortype
             Next
+            error_count = errorcollection_104.Count
             errorcollection_104 = Nothing
 
             Return True

@@ -9,6 +9,8 @@ Public Class RecordTests
                                       AsVersion("130", "01.40", "20050315"), AsVersion("130", "01.50", "20070315"), Rec("160"), Rec("200")}
             Assert.Empty(Check(record))
         Next
+        ' An unknown SSN may be sent as asterisks; the item then reads as unknown.
+        Assert.Empty(Check(Patch(Rec("130"), "M0064_SSN", "", "M0064_SSN_UK", "*")))
     End Sub
 
     <Fact>

@@ -47,6 +47,7 @@ Friend Module TestRecords
         Dim count As Integer, found() As String = Nothing, names() As String = Nothing, types() As String = Nothing
         Assert.True(New clsEasyValidate().ErrorCheck_Oasis_v2(Left(record, 1446), Dir, Dir, False, count, found, names, types, ignoreExtraData))
         If found Is Nothing Then Return New String() {}
+        Assert.Equal(found.Length - 1, count)
         Return found.Skip(1).ToArray()
     End Function
 
