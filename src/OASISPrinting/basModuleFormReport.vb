@@ -3,7 +3,7 @@ Imports System.ComponentModel
 
 Module basModuleFormReport
 
-    Public Function GenerateModuleFormReports(ByVal n As clsFormReportArgs, ByVal worker As BackgroundWorker, ByVal e As DoWorkEventArgs) As Collection
+    Public Function GenerateModuleFormReports(ByVal reportargs As clsFormReportArgs, ByVal worker As BackgroundWorker, ByVal e As DoWorkEventArgs) As Collection
 
         Dim locsql As String
         Dim v, m, i, k, rowindex As Integer
@@ -11,10 +11,9 @@ Module basModuleFormReport
         Dim formreport_coll As New Collection
         Dim cnt As Integer = 0
         Dim prevmodule As String = Nothing
-        Dim prev_prevmodule As String = Nothing
-        Dim data100 As String = Nothing
-        Dim prev_data100 As String = Nothing
-        Dim title100 As String = Nothing
+        Dim fieldprefix As String = Nothing
+        Dim lastchoice_value As String = Nothing
+        Dim lastchoice_title As String = Nothing
         Dim percent_complete As Integer = 0
 
         GenerateModuleFormReports = Nothing
@@ -23,21 +22,21 @@ Module basModuleFormReport
 
         For i = 1 To 4
             Dim screenlist As String = "NONE;"
-            If i = 1 And n.DoAgency Then
+            If i = 1 And reportargs.DoAgency Then
                 gotmodule = True
                 screenlist = Nothing
-            ElseIf i = 2 And n.DoPatient Then
+            ElseIf i = 2 And reportargs.DoPatient Then
                 gotmodule = True
                 screenlist = Nothing
-            ElseIf i = 3 And n.DoSystem Then
+            ElseIf i = 3 And reportargs.DoSystem Then
                 gotmodule = True
                 screenlist = Nothing
             ElseIf i = 4 Then
                 screenlist = Nothing
-                For k = 0 To UBound(n.ScreenArr)
+                For k = 0 To UBound(reportargs.ScreenArr)
                     ' Joins the chosen screens with a trailing ";", for example {"A","B"} gives
                     ' "A;B;". A list of just "NONE" leaves gotmodule unchanged.
-                    screenlist = screenlist & n.ScreenArr(k) & ";"
+                    screenlist = screenlist & reportargs.ScreenArr(k) & ";"
                 Next k
                 If screenlist <> "NONE;" Then gotmodule = True
             End If
@@ -55,7 +54,7 @@ Module basModuleFormReport
                 ' Picks the suffix of the position table, ModuleName & code. For example, "01.60"
                 ' reads ModuleName & "160". Unlisted versions fall back to "200", and "01.10"
                 ' shares "120" with "01.20".
-                Select Case n.AsmtSpec
+                Select Case reportargs.AsmtSpec
                     Case "02.00"
                         asmt_spec_code = "200"
                     Case "01.60"
@@ -82,7 +81,7 @@ Module basModuleFormReport
                          "(((SCREENSETS INNER JOIN SCREENLEVEL_XWALKTEST ON SCREENSETS.SCREENSETNAME = SCREENLEVEL_XWALKTEST.SCREENSETNAME) " & _
                          " INNER JOIN VIEWS ON SCREENLEVEL_XWALKTEST.SCREENNAME = VIEWS.SCREENNAME) " & _
                          " INNER JOIN MASTER ON VIEWS.fieldname=master.fieldname)   " & _
-                         " WHERE screensets.screensetname='" & Replace(n.ScreensetName, "'", "''") & "' " & _
+                         " WHERE screensets.screensetname='" & Replace(reportargs.ScreensetName, "'", "''") & "' " & _
                          " ORDER BY screenlevel_xwalktest.order,views.order;"
 
                 Dim m_rs_base As DataSet = Transaction.OpenRecordset(locsql, ModuleDictConn)
@@ -103,11 +102,11 @@ Module basModuleFormReport
                     " field_start_position,field_len,checklistcnt FROM " & ModuleName & asmt_spec_code & " WHERE fieldname = '" & Replace(row("thefieldname") & "", "'", "''") & "' ORDER BY checklistcnt ASC"
                     Dim m_rs As DataSet = Transaction.OpenRecordset(sql, ModuleDictConn)
 
-                    data100 = Mid(row("thefieldname"), 1, 5)
+                    fieldprefix = Mid(row("thefieldname"), 1, 5)
                     ' Wrapping both sides in ";" makes this a whole-name match. For example, the
                     ' list "AB;C;" does not match screen "B". "ALL;" selects every screen, and
                     ' fields whose names start with HIPPS are never listed.
-                    If data100 <> "HIPPS" And (screenlist = "ALL;" Or InStr(";" & screenlist, ";" & row("thescreen") & ";") > 0) Then
+                    If fieldprefix <> "HIPPS" And (screenlist = "ALL;" Or InStr(";" & screenlist, ";" & row("thescreen") & ";") > 0) Then
 
                         ' prevmodule is updated on every row, filtered or not. This only produces
                         ' one heading per screen because the dictionary query orders rows by
@@ -125,13 +124,13 @@ Module basModuleFormReport
                             ' string, so a null start position yields no value instead of an
                             ' error.
                             If (m_rs.Tables("BASE").Rows(0)("field_start_position") & Nothing) <> Nothing Then
-                                datastring = Build_Datastring(n.ExportString, m_rs.Tables("BASE").Rows(0)("field_start_position"), m_rs.Tables("BASE").Rows(0)("field_len"), row("theedittype"), row("fieldvalue") & Nothing, row("thetag") & Nothing)
+                                datastring = Build_Datastring(reportargs.ExportString, m_rs.Tables("BASE").Rows(0)("field_start_position"), m_rs.Tables("BASE").Rows(0)("field_len"), row("theedittype"), row("fieldvalue") & Nothing, row("thetag") & Nothing)
                             End If
                         Else  'Patient ID is not specified in dataset
                             ' Without position rows, M0020_PAT_ID is filled from the caller's
                             ' patient id. Any other such field stays empty.
                             If Trim(row("thefieldname") & Nothing) = "M0020_PAT_ID" Then
-                                datastring = n.PatientId
+                                datastring = reportargs.PatientId
                             End If
                         End If
                         datastring = Trim(datastring)
@@ -150,7 +149,7 @@ Module basModuleFormReport
                                         End If
                                         datastring = Nothing
                                         If (m_rs.Tables("BASE").Rows(m)("field_start_position") & Nothing) <> Nothing Then
-                                            datastring = Build_Datastring(n.ExportString, m_rs.Tables("BASE").Rows(m)("field_start_position"), m_rs.Tables("BASE").Rows(m)("field_len"), row("theedittype"), row("fieldvalue") & Nothing, row("thetag") & Nothing)
+                                            datastring = Build_Datastring(reportargs.ExportString, m_rs.Tables("BASE").Rows(m)("field_start_position"), m_rs.Tables("BASE").Rows(m)("field_len"), row("theedittype"), row("fieldvalue") & Nothing, row("thetag") & Nothing)
                                         End If
                                         datastring = Trim(datastring)
                                         Build_Report_Form_Collection(formreport_coll, ParseChar(row("fielddata"), v - 1, ";") & Nothing, "T", False, False, False, datastring)
@@ -172,19 +171,19 @@ Module basModuleFormReport
                                                 Build_Report_Form_Collection(formreport_coll, IIf(Trim(row("thememotitle") & Nothing) = Nothing, row("thefieldtitle") & Nothing, row("thememotitle")), Nothing, False, False, False, Nothing)
                                             End If
                                             v = 1
-                                            title100 = ParseChar(row("fielddata"), k - 1, ";")
-                                            prev_data100 = datastring
+                                            lastchoice_title = ParseChar(row("fielddata"), k - 1, ";")
+                                            lastchoice_value = datastring
                                         Else
                                             datastring = Nothing
                                             If (m_rs.Tables("BASE").Rows(m)("field_start_position") & Nothing) <> Nothing Then
-                                                datastring = Build_Datastring(n.ExportString, m_rs.Tables("BASE").Rows(m)("field_start_position"), m_rs.Tables("BASE").Rows(m)("field_len"), row("theedittype"), row("fieldvalue") & Nothing, row("thetag") & Nothing)
+                                                datastring = Build_Datastring(reportargs.ExportString, m_rs.Tables("BASE").Rows(m)("field_start_position"), m_rs.Tables("BASE").Rows(m)("field_len"), row("theedittype"), row("fieldvalue") & Nothing, row("thetag") & Nothing)
                                             End If
                                             datastring = Trim(datastring)
                                             Build_Report_Form_Collection(formreport_coll, ParseChar(row("fielddata"), v - 1, ";") & Nothing, "T", False, False, False, datastring)
                                             v = v + 1
                                         End If
                                     Next m
-                                    Build_Report_Form_Collection(formreport_coll, title100, "T", False, False, False, prev_data100)
+                                    Build_Report_Form_Collection(formreport_coll, lastchoice_title, "T", False, False, False, lastchoice_value)
                                 End If
                             End If
                         ElseIf row("theedittype") = 1 Then
@@ -207,7 +206,6 @@ Module basModuleFormReport
 
                     End If
 
-                    prev_prevmodule = row("thefieldname") & Nothing
                     prevmodule = row("thescreen") & Nothing
                     m_rs.Dispose()
                     row = Nothing
@@ -285,7 +283,7 @@ ModuleFormError:
         Dim n As Integer
         Dim templine1 As String = Nothing
         Dim tempstring As String = Nothing
-        Dim locsql As String = Nothing
+        Dim lookupcode As String = Nothing
         Dim rs As DataSet = Nothing
 
         On Error Resume Next
@@ -326,15 +324,15 @@ ModuleFormError:
                 ' Codes are looked up without the dot, so "250.00" is queried as "25000" and shown
                 ' as "(250.00) " followed by the abbreviation. With no ICD9 connection, or no
                 ' matching row, the raw text is returned.
-                locsql = Trim(Mid(templine, 1, InStr(templine, ".") - 1) & Mid(templine, InStr(templine, ".") + 1))
+                lookupcode = Trim(Mid(templine, 1, InStr(templine, ".") - 1) & Mid(templine, InStr(templine, ".") + 1))
             Else
-                locsql = Trim(templine)
+                lookupcode = Trim(templine)
             End If
             ' A tag containing ";PROC;" switches the lookup from diagnosis to procedure codes.
             If InStr(fieldtag, ";PROC;") > 0 Then
-                tempstring = "SELECT abbrev FROM icd9proc WHERE code = '" & Replace(locsql, "'", "''") & "'"
+                tempstring = "SELECT abbrev FROM icd9proc WHERE code = '" & Replace(lookupcode, "'", "''") & "'"
             Else
-                tempstring = "SELECT abbrev FROM icd9diag WHERE code = '" & Replace(locsql, "'", "''") & "'"
+                tempstring = "SELECT abbrev FROM icd9diag WHERE code = '" & Replace(lookupcode, "'", "''") & "'"
             End If
             rs = Transaction.OpenRecordset(tempstring, ModuleICD9Conn)
             If rs.Tables("BASE").Rows.Count > 0 Then
@@ -360,7 +358,6 @@ ModuleFormError:
         ' Errors skip only the failing statement, so a partly filled header can still be added.
         On Error GoTo Build_Header_Error
 
-        Dim templine As String
         Dim tempversion As String
         Dim tempdatastring As String
         Dim newformheader As clsFormHeader
@@ -371,16 +368,11 @@ ModuleFormError:
         tempversion = Trim(Build_Datastring(datastring, 35, 5, 18, Nothing, Nothing))
         newformheader = New clsFormHeader
 
-        templine = Build_Datastring(datastring, 207, 18, 18, Nothing, Nothing)
-        newformheader.LastName = templine
-        templine = Build_Datastring(datastring, 194, 12, 18, Nothing, Nothing)
-        newformheader.FirstName = templine
-        templine = Build_Datastring(datastring, 254, 9, 18, Nothing, Nothing)
-        newformheader.SSN = templine
-        templine = Build_Datastring(datastring, 177, 8, 10, Nothing, Nothing)
-        newformheader.SOCDate = templine
-        templine = Build_Datastring(datastring, 302, 8, 10, Nothing, Nothing)
-        newformheader.M0090Date = templine
+        newformheader.LastName = Build_Datastring(datastring, 207, 18, 18, Nothing, Nothing)
+        newformheader.FirstName = Build_Datastring(datastring, 194, 12, 18, Nothing, Nothing)
+        newformheader.SSN = Build_Datastring(datastring, 254, 9, 18, Nothing, Nothing)
+        newformheader.SOCDate = Build_Datastring(datastring, 177, 8, 10, Nothing, Nothing)
+        newformheader.M0090Date = Build_Datastring(datastring, 302, 8, 10, Nothing, Nothing)
         newformheader.EffDate = locEffDate
 
         ' Version 1.04 records carry no HIPPS data, so fixed text is shown instead of reading
@@ -390,10 +382,8 @@ ModuleFormError:
             newformheader.HIPPSVer = "n/a"
             newformheader.HIPPSClaimKey = "n/a"
         Else
-            templine = Build_Datastring(datastring, 1081, 5, 18, Nothing, Nothing)
-            newformheader.HIPPS = templine
-            templine = Build_Datastring(datastring, 1091, 5, 18, Nothing, Nothing)
-            newformheader.HIPPSVer = templine
+            newformheader.HIPPS = Build_Datastring(datastring, 1081, 5, 18, Nothing, Nothing)
+            newformheader.HIPPSVer = Build_Datastring(datastring, 1091, 5, 18, Nothing, Nothing)
             ' The claim key is only set when a HIPPS code is present. Otherwise it keeps whatever
             ' default clsFormHeader gives it.
             If Trim(newformheader.HIPPS) <> Nothing Then

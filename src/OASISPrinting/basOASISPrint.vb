@@ -27,16 +27,14 @@ Module basOASISPrint
 		Dim locEffDate As String
 		Dim locClaimKey As String
 
-		Dim ModuleDataSet As DataSet = Nothing
-
 		OLocAgencyId = IIf(CustAgencyID = Nothing, Nothing, CustAgencyID)
 		OLocAgencyName = IIf(CustAgencyName = Nothing, Nothing, CustAgencyName)
 
 		OPatientId = Trim(Mid(locExportString, 157, 20))
 
-		Dim locAsmtCorrNum As String
+		Dim locAsmtReason As String
 		Dim CorrSpec As String = Nothing
-		locAsmtCorrNum = Trim(Mid(locExportString, 310, 2))
+		locAsmtReason = Trim(Mid(locExportString, 310, 2))
 		CurrentCorrNum = Trim(Mid(locExportString, 3, 2))
 
 		locSpecVer = Trim(Mid(locExportString, 35, 5))
@@ -45,7 +43,7 @@ Module basOASISPrint
 		SwitchDictionary(locSpecVer, False)
 
 		If CurrentCorrNum <> "00" And CurrentCorrNum <> "99" And CurrentCorrNum <> Nothing Then
-			Select Case locAsmtCorrNum
+			Select Case locAsmtReason
 				Case "01", "02"
 					CorrSpec = "HHASS00K"
 				Case "03"
@@ -62,7 +60,7 @@ Module basOASISPrint
 					CorrSpec = "HHASS00O"
 			End Select
 		Else
-			Select Case locAsmtCorrNum
+			Select Case locAsmtReason
 				Case "01", "02", "03"
 					CorrSpec = "HHASS00A"
 				Case "04", "05"

@@ -28,20 +28,20 @@ Public Class frmAR3Viewer
         ' exports and Print.
         rpt.Run()
 
-        Dim pubdatafilename As String
+        Dim datafilename As String
         Dim datafile As String
         ' Builds a time-stamped default name from the culture's general date/time. The slashes,
         ' spaces and colons are replaced because they are not allowed in file names. Other
         ' separators a culture may use pass through unchanged.
-        pubdatafilename = "hha_form_report_" & Replace(Replace(Replace(Now.ToString("G"), "/", "-"), " ", "_"), ":", "-")
+        datafilename = "hha_form_report_" & Replace(Replace(Replace(Now.ToString("G"), "/", "-"), " ", "_"), ":", "-")
 
         ' Appending vbNullString turns a Nothing ReportPath into an empty string, so Trim cannot
         ' fail. A blank or empty path falls back to the program's startup folder.
         If Trim(ReportPath & vbNullString) = vbNullString Then
-            datafile = Windows.Forms.Application.StartupPath & "\" & pubdatafilename & ".pdf"
+            datafile = Windows.Forms.Application.StartupPath & "\" & datafilename & ".pdf"
         Else
             ' The file name is appended directly, so the qualified path must end in a separator.
-            datafile = QualifyPath(ReportPath) & pubdatafilename & ".pdf"
+            datafile = QualifyPath(ReportPath) & datafilename & ".pdf"
         End If
         ' This is the default name for every export dialog. The other formats swap its ".pdf"
         ' ending, so it must end in lowercase ".pdf".

@@ -91,7 +91,7 @@ SortError:
     Private Sub frmOASISReportScreens_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyUp
     End Sub
 
-    Private Sub ButtonCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonClose.Click
+    Private Sub ButtonClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonClose.Click
 
         HeaderColl = Nothing
         FooterColl = Nothing
@@ -136,8 +136,7 @@ SortError:
                 Build_Header(pubExportString, HeaderColl, CurrentCorrNum, pubpatientID, pubEffDate, pubClaimKey)
                 Build_Footer(FooterColl, pubAgencyname, pubAgencynumb)
 
-                Dim objRpt As clsFormReportArgs = Nothing
-                objRpt = New clsFormReportArgs
+                Dim objRpt As New clsFormReportArgs
                 With objRpt
                     .ExportString = pubExportString
                     .AgencyName = pubAgencyname
@@ -189,7 +188,7 @@ SortError:
     End Sub
 
 
-    Private Sub ButtonCancel_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButtonClose.GotFocus
+    Private Sub ButtonClose_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButtonClose.GotFocus
     End Sub
 
     Private Sub btnSelectAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSelectAll.Click
@@ -242,9 +241,7 @@ SortError:
             Dim rpt As New ar3FormReport
             Dim viewer As New frmAR3Viewer
 
-            rpt = New ar3FormReport
             rpt.LoadReportData("OASIS Report", e.Result, HeaderColl, FooterColl)
-            viewer = New frmAR3Viewer
             viewer.RunModuleFormReport(rpt, Windows.Forms.Application.StartupPath, Nothing, False, "OASIS Form Report")
 
             rpt = Nothing
