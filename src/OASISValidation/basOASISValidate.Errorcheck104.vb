@@ -14,16 +14,16 @@ Partial Module basOASISValidate
 
         'THIS ROUTINE WILL PERFORM ERROR CHECKS ON AN OASIS RECORD FOR LAYOUT VERSION 1.04
 
-        Dim invalid_Age As Boolean
+        Dim invalid_reason As Boolean
         Dim MoreAssessments As Boolean
         Dim loc_NO_RPT_UNK_ERR As Boolean
         Dim loc_NO_CONT_DSCHRG_ERR As Boolean
-        Dim lockdatestr As String
+        Dim m0090datestr As String
         Dim datastring As String
-        Dim alphstring As String
+        Dim mm As String
         Dim dd As String
         Dim yyyy As String
-        Dim QTRchk As String
+        Dim yyyychk As String
         Dim rsOASIS As DataSet
         Dim rsOASIStable As DataSet
         Dim holdICD9gendx1 As String
@@ -35,8 +35,8 @@ Partial Module basOASISValidate
         Dim FDIAG2 As String
         Dim FDIAG3 As String
         Dim FDIAG4 As String
-        Dim recert_to_run As Boolean
-        Dim locbowelconcomment As String
+        Dim is_icd_field As Boolean
+        Dim locbowelincont As String
         Dim locallowedvals As String
         Dim holdM0903 As String
         Dim holdM0906 As String
@@ -46,19 +46,19 @@ Partial Module basOASISValidate
         Dim holdM0170 As String
         Dim holdM0350 As String
         Dim holdm0360 As String
-        Dim holdICD9genPDGM As String
+        Dim holdICD9genM0230 As String
         Dim holddisdt As String
         Dim holddobdt As String
-        Dim roc_days As Integer
-        Dim vb_roc_days As Object
+        Dim recert_days As Integer
+        Dim recert_end_dt As Object
         Dim assessmentnumber As Integer
         Dim assess_reason As String
-        Dim holdfname As String
-        Dim deletestring As String
+        Dim holdeffectivedt As String
+        Dim checkliststring As String
         Dim vb_end_position As Integer
         Dim vb_inst_position As Integer
-        Dim vb_str_one As String
-        Dim vb_one_obj As String
+        Dim checkclearmask As String
+        Dim checklistcopy As String
         Dim lockdate As String
         Dim x As Integer
         Dim b As Integer
@@ -79,19 +79,19 @@ Partial Module basOASISValidate
         'BUILD RECORD SET DATA STRING FROM OASIS DATA STRING.
         Build_OASIS_Rset_Data_From_String(locdatastring, OASIS_vars)
 
-        lockdatestr = Mid(locdatastring, OASIS_vars("M0090_INFO_COMPLETED_DT").StartPos, OASIS_vars("M0090_INFO_COMPLETED_DT").Length)
+        m0090datestr = Mid(locdatastring, OASIS_vars("M0090_INFO_COMPLETED_DT").StartPos, OASIS_vars("M0090_INFO_COMPLETED_DT").Length)
 
         'IS THE DATE A VALID DATE?
-        lockdatestr = Mid(lockdatestr, 5, 2) & "/" & Mid(lockdatestr, 7, 2) & "/" & Mid(lockdatestr, 1, 4)
+        m0090datestr = Mid(m0090datestr, 5, 2) & "/" & Mid(m0090datestr, 7, 2) & "/" & Mid(m0090datestr, 1, 4)
 
         ' This runs before the length check. A record too short to reach M0090 yields "//" and is
         ' passed over here. The date is stored as yyyymmdd, so "20000115" becomes "01/15/2000".
-        If Not Trim(lockdatestr) = "//" And IsDate(lockdatestr) Then
+        If Not Trim(m0090datestr) = "//" And IsDate(m0090datestr) Then
             ' A 1.04 record must be completed between 07/19/1999 and 09/30/2000, both inclusive. A
             ' date outside that range is FATAL.
-            If CDate(lockdatestr) > CDate("09/30/2000") Then
+            If CDate(m0090datestr) > CDate("09/30/2000") Then
                 Build_Error_Collection("M0090_INFO_COMPLETED_DT", -1, "The M0090_INFO_COMPLETED_DT date must be prior to 10/01/2000 for a 1.04 assessment.", "FATAL", loc_OASIS_error_set)
-            ElseIf CDate(lockdatestr) < CDate("07/19/1999") Then
+            ElseIf CDate(m0090datestr) < CDate("07/19/1999") Then
                 Build_Error_Collection("M0090_INFO_COMPLETED_DT", -1, "The M0090_INFO_COMPLETED_DT date must be on or after 07/19/1999 for a 1.04 assessment.", "FATAL", loc_OASIS_error_set)
             End If
         End If
@@ -135,18 +135,18 @@ Partial Module basOASISValidate
         ' the length test, and "11" fails the range test. All the reason comparisons below use the
         ' two-character form.
         If Len(Trim(assess_reason)) <> 2 Then
-            invalid_Age = True
+            invalid_reason = True
         End If
 
         If IsNumeric(assess_reason) Then
             If Val(assess_reason) < 1 Or Val(assess_reason) > 10 Then
-                invalid_Age = True
+                invalid_reason = True
             End If
         Else
-            invalid_Age = True
+            invalid_reason = True
         End If
 
-        If invalid_Age Then
+        If invalid_reason Then
             Build_Error_Collection("M0100_ASSMT_REASON", -1, "The M0100 reason for assessment value is invalid", "FATAL", loc_OASIS_error_set)
         End If
 
@@ -435,17 +435,17 @@ Partial Module basOASISValidate
                         End If
                         ' M0550 is judged against the last M0540 value. If M0540 is "NA", M0550
                         ' must be 01 or 02; otherwise it must be 00.
-                        locbowelconcomment = datastring
+                        locbowelincont = datastring
                     End If
 
                     If InStr(OASIS_vars(x).fieldname, "M0550") > 0 Then
-                        If locbowelconcomment = "NA" Then
+                        If locbowelincont = "NA" Then
                             If Not datastring = "01" And Not datastring = "02" Then
                                 Build_Error_Collection(OASIS_vars(x).location, x, "When M0540 bowel incontinence is NA, M0550 ostomy must be 01 or 02", "ERROR", loc_OASIS_error_set, OASIS_vars(x).Location, OASIS_vars(x).Form_Desc)
                             End If
                         Else
                             If Not datastring = "00" Then
-                                Build_Error_Collection(OASIS_vars(x).location, x, "For the current value of M0540 bowel incontinence (" & Trim(locbowelconcomment) & "), M0550 ostomy must be 00", "ERROR", loc_OASIS_error_set, OASIS_vars(x).Location, OASIS_vars(x).Form_Desc)
+                                Build_Error_Collection(OASIS_vars(x).location, x, "For the current value of M0540 bowel incontinence (" & Trim(locbowelincont) & "), M0550 ostomy must be 00", "ERROR", loc_OASIS_error_set, OASIS_vars(x).Location, OASIS_vars(x).Form_Desc)
                             End If
                         End If
                     End If
@@ -477,9 +477,9 @@ Partial Module basOASISValidate
                         ' Date fields are stored as yyyymmdd and rebuilt here as mm/dd/yyyy. A
                         ' blank month or day becomes two spaces so the slashes stay at positions 3
                         ' and 6. For example, "19990719" becomes "07/19/1999".
-                        alphstring = Mid(datastring, 5, 2)
-                        If Trim(alphstring) = vbNullString Then
-                            alphstring = Space(2)
+                        mm = Mid(datastring, 5, 2)
+                        If Trim(mm) = vbNullString Then
+                            mm = Space(2)
                         End If
                         dd = Mid(datastring, 7, 2)
                         If Trim(dd) = vbNullString Then
@@ -490,13 +490,13 @@ Partial Module basOASISValidate
                         'CHECK THE YEAR HERE:
                         yyyy = Mid(datastring, 1, 4)
 
-                        datastring = alphstring & "/" & dd & "/" & yyyy
+                        datastring = mm & "/" & dd & "/" & yyyy
 
                         ' A year holding a dash is not checked here. Otherwise, for example,
                         ' "0999" gives Val 999, which has three digits and is rejected.
                         If InStr(yyyy, "-") = 0 Then
-                            QTRchk = Trim(Val(yyyy))
-                            If Len(QTRchk) < 4 Then
+                            yyyychk = Trim(Val(yyyy))
+                            If Len(yyyychk) < 4 Then
                                 Build_Error_Collection(OASIS_vars(x).location, x, "Date contains an invalid year", "ERROR", loc_OASIS_error_set, OASIS_vars(x).Location, OASIS_vars(x).Form_Desc)
                             End If
 
@@ -506,16 +506,16 @@ Partial Module basOASISValidate
                         'CHECK BIRTHDATE ONLY.
                         If InStr(OASIS_vars(x).fieldname, "M0066") > 0 Then
                             If Not datastring = "--/--/----" Then
-                                If Trim(alphstring) = vbNullString And Not Trim(dd) = vbNullString Then
+                                If Trim(mm) = vbNullString And Not Trim(dd) = vbNullString Then
                                     Build_Error_Collection(OASIS_vars(x).location, x, "A day cannot be specified without a month for the birthdate", "ERROR", loc_OASIS_error_set, OASIS_vars(x).Location, OASIS_vars(x).Form_Desc)
                                 End If
                                 'don't require month or day on DOB
-                                If Trim(alphstring) = vbNullString Then
+                                If Trim(mm) = vbNullString Then
                                     ' Only the birthdate may omit month or day, which default to
                                     ' 01. For example, "1935    " becomes "01/01/1935". A day
                                     ' given without a month is still an error.
                                     Mid(datastring, 1, 2) = "01"
-                                    alphstring = "01"
+                                    mm = "01"
                                 End If
 
                                 If Trim(dd) = vbNullString Then
@@ -534,7 +534,7 @@ Partial Module basOASISValidate
                             ' Only dates that pass every test are copied into the hold variables.
                             ' A blank or invalid date leaves its hold value empty for the
                             ' cross-date checks after the loop.
-                            If Not IsDate(datastring) Or Val(Mid(datastring, 1, 2)) > 12 Or Not Len(Trim(alphstring)) = 2 Or Not Len(Trim(dd)) = 2 Or Not Len(Trim(yyyy)) = 4 Then
+                            If Not IsDate(datastring) Or Val(Mid(datastring, 1, 2)) > 12 Or Not Len(Trim(mm)) = 2 Or Not Len(Trim(dd)) = 2 Or Not Len(Trim(yyyy)) = 4 Then
                                 Build_Error_Collection(OASIS_vars(x).location, x, "Invalid Date (" & datastring & ")", "ERROR", loc_OASIS_error_set, OASIS_vars(x).Location, OASIS_vars(x).Form_Desc)
                             Else
                                 If InStr(OASIS_vars(x).fieldname, "M0030") > 0 Then
@@ -584,7 +584,7 @@ Partial Module basOASISValidate
                     End If
 
                     If InStr(OASIS_vars(x).fieldname, "M0190") > 0 Then
-                        recert_to_run = True
+                        is_icd_field = True
 
                         ' The ICD chains only see non-blank codes, since blank values never reach
                         ' this branch. Each later code must differ from the earlier ones, and all
@@ -600,7 +600,7 @@ Partial Module basOASISValidate
                             End If
                         End If
                     ElseIf InStr(OASIS_vars(x).fieldname, "M0210") > 0 Then
-                        recert_to_run = True
+                        is_icd_field = True
 
                         If InStr(OASIS_vars(x).fieldname, "_ICD1") > 0 Then
                             holdICD9gendx = datastring
@@ -629,58 +629,58 @@ Partial Module basOASISValidate
                             End If
                         End If
                     ElseIf InStr(OASIS_vars(x).fieldname, "M0230") > 0 And InStr(OASIS_vars(x).fieldname, "_ICD") > 0 Then
-                        recert_to_run = True
-                        holdICD9genPDGM = datastring
+                        is_icd_field = True
+                        holdICD9genM0230 = datastring
                     ElseIf InStr(OASIS_vars(x).fieldname, "M0240") > 0 And InStr(OASIS_vars(x).fieldname, "_ICD") > 0 Then
-                        recert_to_run = True
+                        is_icd_field = True
 
                         If InStr(OASIS_vars(x).fieldname, "DIAG1") > 0 Then
-                            If datastring = holdICD9genPDGM Then
+                            If datastring = holdICD9genM0230 Then
                                 Build_Error_Collection(OASIS_vars(x).location, x, "M0240 other ICD9 code 1 cannot equal previous ICD9 code", "ERROR", loc_OASIS_error_set, OASIS_vars(x).Location, OASIS_vars(x).Form_Desc)
                             End If
-                            If Len(Trim(holdICD9genPDGM)) <= 0 Then
+                            If Len(Trim(holdICD9genM0230)) <= 0 Then
                                 Build_Error_Collection(OASIS_vars(x).location, x, "M0240 other ICD9 code 1 must be blank when previous ICD9 code is blank", "ERROR", loc_OASIS_error_set, OASIS_vars(x).Location, OASIS_vars(x).Form_Desc)
                             End If
                             FDIAG1 = datastring
                         ElseIf InStr(OASIS_vars(x).fieldname, "DIAG2") > 0 Then
-                            If datastring = holdICD9genPDGM Or datastring = FDIAG1 Then
+                            If datastring = holdICD9genM0230 Or datastring = FDIAG1 Then
                                 Build_Error_Collection(OASIS_vars(x).location, x, "M0240 other ICD9 code 2 cannot equal a previous ICD9 code", "ERROR", loc_OASIS_error_set, OASIS_vars(x).Location, OASIS_vars(x).Form_Desc)
                             End If
-                            If Len(Trim(holdICD9genPDGM)) <= 0 Or Len(Trim(FDIAG1)) <= 0 Then
+                            If Len(Trim(holdICD9genM0230)) <= 0 Or Len(Trim(FDIAG1)) <= 0 Then
                                 Build_Error_Collection(OASIS_vars(x).location, x, "M0240 other ICD9 code 2 must be blank when previous ICD9 code is blank", "ERROR", loc_OASIS_error_set, OASIS_vars(x).Location, OASIS_vars(x).Form_Desc)
                             End If
                             FDIAG2 = datastring
                         ElseIf InStr(OASIS_vars(x).fieldname, "DIAG3") > 0 Then
-                            If datastring = holdICD9genPDGM Or datastring = FDIAG1 Or datastring = FDIAG2 Then
+                            If datastring = holdICD9genM0230 Or datastring = FDIAG1 Or datastring = FDIAG2 Then
                                 Build_Error_Collection(OASIS_vars(x).location, x, "M0240 other ICD9 code 3 cannot equal a previous ICD9 code", "ERROR", loc_OASIS_error_set, OASIS_vars(x).Location, OASIS_vars(x).Form_Desc)
                             End If
-                            If Len(Trim(holdICD9genPDGM)) <= 0 Or Len(Trim(FDIAG1)) <= 0 Or Len(Trim(FDIAG2)) <= 0 Then
+                            If Len(Trim(holdICD9genM0230)) <= 0 Or Len(Trim(FDIAG1)) <= 0 Or Len(Trim(FDIAG2)) <= 0 Then
                                 Build_Error_Collection(OASIS_vars(x).location, x, "M0240 other ICD9 code 3 must be blank when previous ICD9 code is blank", "ERROR", loc_OASIS_error_set, OASIS_vars(x).Location, OASIS_vars(x).Form_Desc)
                             End If
                             FDIAG3 = datastring
                         ElseIf InStr(OASIS_vars(x).fieldname, "DIAG4") > 0 Then
-                            If datastring = holdICD9genPDGM Or datastring = FDIAG1 Or datastring = FDIAG2 Or datastring = FDIAG3 Then
+                            If datastring = holdICD9genM0230 Or datastring = FDIAG1 Or datastring = FDIAG2 Or datastring = FDIAG3 Then
                                 Build_Error_Collection(OASIS_vars(x).location, x, "M0240 other ICD9 code 4 cannot equal a previous ICD9 code", "ERROR", loc_OASIS_error_set, OASIS_vars(x).Location, OASIS_vars(x).Form_Desc)
                             End If
-                            If Len(Trim(holdICD9genPDGM)) <= 0 Or Len(Trim(FDIAG1)) <= 0 Or Len(Trim(FDIAG2)) <= 0 Or Len(Trim(FDIAG3)) <= 0 Then
+                            If Len(Trim(holdICD9genM0230)) <= 0 Or Len(Trim(FDIAG1)) <= 0 Or Len(Trim(FDIAG2)) <= 0 Or Len(Trim(FDIAG3)) <= 0 Then
                                 Build_Error_Collection(OASIS_vars(x).location, x, "M0240 other ICD9 code 4 must be blank when previous ICD9 code is blank", "ERROR", loc_OASIS_error_set, OASIS_vars(x).Location, OASIS_vars(x).Form_Desc)
                             End If
                             FDIAG4 = datastring
                         ElseIf InStr(OASIS_vars(x).fieldname, "DIAG5") > 0 Then
-                            If datastring = holdICD9genPDGM Or datastring = FDIAG1 Or datastring = FDIAG2 Or datastring = FDIAG3 Or datastring = FDIAG4 Then
+                            If datastring = holdICD9genM0230 Or datastring = FDIAG1 Or datastring = FDIAG2 Or datastring = FDIAG3 Or datastring = FDIAG4 Then
                                 Build_Error_Collection(OASIS_vars(x).location, x, "M0240 other ICD9 code 5 cannot equal a previous ICD9 code", "ERROR", loc_OASIS_error_set, OASIS_vars(x).Location, OASIS_vars(x).Form_Desc)
                             End If
-                            If Len(Trim(holdICD9genPDGM)) <= 0 Or Len(Trim(FDIAG1)) <= 0 Or Len(Trim(FDIAG2)) <= 0 Or Len(Trim(FDIAG3)) <= 0 Or Len(Trim(FDIAG4)) <= 0 Then
+                            If Len(Trim(holdICD9genM0230)) <= 0 Or Len(Trim(FDIAG1)) <= 0 Or Len(Trim(FDIAG2)) <= 0 Or Len(Trim(FDIAG3)) <= 0 Or Len(Trim(FDIAG4)) <= 0 Then
                                 Build_Error_Collection(OASIS_vars(x).location, x, "M0240 other ICD9 code 5 must be blank when previous ICD9 code is blank", "ERROR", loc_OASIS_error_set, OASIS_vars(x).Location, OASIS_vars(x).Form_Desc)
                             End If
                         End If
                     Else
                         ' The position checks below run only for the M0190, M0210, M0230 and M0240
                         ' fields matched above.
-                        recert_to_run = False
+                        is_icd_field = False
                     End If
 
-                    If recert_to_run Then
+                    If is_icd_field Then
 
                         If Len(Trim(Mid(datastring, 1, 1))) > 0 Then
                             Build_Error_Collection(OASIS_vars(x).location, x, "First position of ICD9 code must be a space", "ERROR", loc_OASIS_error_set, OASIS_vars(x).Location, OASIS_vars(x).Form_Desc)
@@ -732,11 +732,11 @@ Partial Module basOASISValidate
 
                     'ADD UP THE CHECKLIST'S VALUES.
                     If OASIS_vars(x).edittype = 2 Then
-                        ' Checklist items (edittype 2) add their "0"/"1" to deletestring in loop
+                        ' Checklist items (edittype 2) add their "0"/"1" to checkliststring in loop
                         ' order. ChecklistCnt = 1 marks the last item, where the whole list is
-                        ' judged and deletestring is cleared for the next checklist. Blank or
+                        ' judged and checkliststring is cleared for the next checklist. Blank or
                         ' skipped items never reach this point, so they add nothing.
-                        deletestring = deletestring & datastring
+                        checkliststring = checkliststring & datastring
                         'CHECK THE OTHER VALUES AFTER THE LAST FIELD IN THE ENTIRE CHECKLIST.
                         If OASIS_vars(x).ChecklistCnt = 1 Then
                             'IF THE CHECKCLEAR ROUTINE IS CONTAINED IN THE TAG, THEN
@@ -746,7 +746,7 @@ Partial Module basOASISValidate
                                 ' checklist is exclusive. For a five-item checklist the mask is
                                 ' "00001", so checking the last box together with any other box
                                 ' raises a FATAL error.
-                                vb_str_one = StrDup(Len(deletestring) - 1, "0") & "1"
+                                checkclearmask = StrDup(Len(checkliststring) - 1, "0") & "1"
                             Else
                                 'FIND THE LOCATION OF THE CHECKCLEAR LIST
                                 vb_inst_position = InStr(UCase(Trim(OASIS_vars(x).Tag)), "CHECKCLEAR:") + 11
@@ -755,30 +755,30 @@ Partial Module basOASISValidate
                                 ' "100001", and boxes 1 and 6 must each be the only box checked.
                                 ' Mask position b lines up with checklist item b.
                                 vb_end_position = InStr(vb_inst_position, UCase(Trim(OASIS_vars(x).Tag)), ";")
-                                vb_str_one = Mid(OASIS_vars(x).Tag, vb_inst_position, vb_end_position - vb_inst_position)
+                                checkclearmask = Mid(OASIS_vars(x).Tag, vb_inst_position, vb_end_position - vb_inst_position)
                             End If
 
-                            If InStr(deletestring, "1") <= 0 Then
+                            If InStr(checkliststring, "1") <= 0 Then
                                 ' loc_NO_CONT_DSCHRG_ERR is reset for every field. It can only
                                 ' suppress this message when the checklist's last item was the one
                                 ' turned into "0" above.
                                 If Not loc_NO_CONT_DSCHRG_ERR Then
-                                    Build_Error_Collection(OASIS_vars(x - (Len(deletestring) - 1)).location, x - (Len(deletestring) - 1), "No options in the checklist were selected", "ERROR", loc_OASIS_error_set, OASIS_vars(x - (Len(deletestring) - 1)).Location, OASIS_vars(x - (Len(deletestring) - 1)).FieldTitle)
+                                    Build_Error_Collection(OASIS_vars(x - (Len(checkliststring) - 1)).location, x - (Len(checkliststring) - 1), "No options in the checklist were selected", "ERROR", loc_OASIS_error_set, OASIS_vars(x - (Len(checkliststring) - 1)).Location, OASIS_vars(x - (Len(checkliststring) - 1)).FieldTitle)
                                 End If
                             Else
-                                For b = 1 To Len(vb_str_one)
+                                For b = 1 To Len(checkclearmask)
                                     'IF THIS CHECKBOX IS CHECKED AND MUST CLEAR THE OTHERS, THEN NO OTHER
                                     'CHECKBOX IN THE CHECKLIST MAY BE CHECKED.
-                                    If Mid(deletestring, b, 1) = "1" And Mid(vb_str_one, b, 1) = "1" Then
-                                        vb_one_obj = deletestring
-                                        Mid(vb_one_obj, b, 1) = "0"
-                                        If InStr(vb_one_obj, "1") > 0 Then
+                                    If Mid(checkliststring, b, 1) = "1" And Mid(checkclearmask, b, 1) = "1" Then
+                                        checklistcopy = checkliststring
+                                        Mid(checklistcopy, b, 1) = "0"
+                                        If InStr(checklistcopy, "1") > 0 Then
                                             ' Item b of a checklist that ends at index x sits at x
-                                            ' - Len(deletestring) + b. For a six-item list ending
+                                            ' - Len(checkliststring) + b. For a six-item list ending
                                             ' at x = 20, item 1 is 15 and item 6 is 20. This only
                                             ' holds while every item of the checklist has added
-                                            ' one character to deletestring.
-                                            Build_Error_Collection(OASIS_vars(x - Len(deletestring) + b).location, x - Len(deletestring) + b, "Value is checked so all other values in checklist should be cleared but are not", "FATAL", loc_OASIS_error_set, OASIS_vars(x - Len(deletestring) + b).Location, OASIS_vars(x - Len(deletestring) + b).Form_Desc)
+                                            ' one character to checkliststring.
+                                            Build_Error_Collection(OASIS_vars(x - Len(checkliststring) + b).location, x - Len(checkliststring) + b, "Value is checked so all other values in checklist should be cleared but are not", "FATAL", loc_OASIS_error_set, OASIS_vars(x - Len(checkliststring) + b).Location, OASIS_vars(x - Len(checkliststring) + b).Form_Desc)
                                         End If
                                     End If
                                 Next b
@@ -787,14 +787,14 @@ Partial Module basOASISValidate
                             If InStr(OASIS_vars(x).fieldname, "M0150") > 0 Then
 
                                 'MEDICARE FFS NEEDS A MEDICARE NUMBER.
-                                If Mid(deletestring, 2, 1) = "1" Then
+                                If Mid(checkliststring, 2, 1) = "1" Then
                                     If OASIS_vars("M0063_MEDICARE_NA").Data = "1" Then
                                         Build_Error_Collection("M0150_CPAY", -1, "Since no M0063 Medicare Number was provided, Medicare FFS cannot be selected for M0150 current payment source", "ERROR", loc_OASIS_error_set, "M0063_MEDICARE_NUM" & " & " & "M0150_CPAY_MCARE_FFS")
                                     End If
                                 End If
 
                                 'MEDICAID FFS NEEDS A MEDICAID NUMBER.
-                                If Mid(deletestring, 4, 1) = "1" Then
+                                If Mid(checkliststring, 4, 1) = "1" Then
                                     If OASIS_vars("M0065_MEDICAID_NA").Data = "1" Then
                                         Build_Error_Collection("M0150_CPAY", -1, "Since no M0065 Medicaid Number was provided, Medicaid FFS cannot be selected for M0150 current payment source", "ERROR", loc_OASIS_error_set, "M0065_MEDICAID_NUM" & " & " & "M0150_CPAY_MCAID_FFS")
                                     End If
@@ -802,8 +802,8 @@ Partial Module basOASISValidate
 
                             End If
 
-                            'RESET DELETESTRING
-                            deletestring = Nothing
+                            'RESET CHECKLISTSTRING
+                            checkliststring = Nothing
 
                         End If
                     End If 'ADD TOGETHER THE CHECKLIST'S VALUES.
@@ -831,15 +831,15 @@ nextfield:
                 If Not assessmentnumber = 0 Then
                     ' The window ends 2 × n months after the start of care, minus one day, and
                     ' opens 4 days earlier. For SOC 01/10/2000 and n = 1, the end is 03/09/2000
-                    ' and roc_days is 60. M0090 must then fall on day 56 to 60, which is
+                    ' and recert_days is 60. M0090 must then fall on day 56 to 60, which is
                     ' 03/05/2000 to 03/09/2000.
-                    vb_roc_days = DateAdd("m", assessmentnumber * 2, holdm0030)
-                    vb_roc_days = DateAdd("d", -1, vb_roc_days)
-                    roc_days = DateDiff("d", holdm0030, vb_roc_days, vbSunday) + 1
-                    If DateDiff("d", holdm0030, holdM0090date, vbSunday) + 1 < roc_days - 4 Then
-                        Build_Error_Collection("M0090_INFO_COMPLETED_DT", -1, "M0090_INFO_COMPLETED_DT (" & holdM0090date & ") is not within the recertification window (" & DateAdd("d", -4, vb_roc_days) & " to " & vb_roc_days & ")", "WARNING", loc_OASIS_error_set)
-                    ElseIf DateDiff("d", holdm0030, holdM0090date, vbSunday) + 1 > roc_days Then
-                        Build_Error_Collection("M0090_INFO_COMPLETED_DT", -1, "M0090_INFO_COMPLETED_DT (" & holdM0090date & ") is not within the recertification window (" & DateAdd("d", -4, vb_roc_days) & " to " & vb_roc_days & ")", "WARNING", loc_OASIS_error_set)
+                    recert_end_dt = DateAdd("m", assessmentnumber * 2, holdm0030)
+                    recert_end_dt = DateAdd("d", -1, recert_end_dt)
+                    recert_days = DateDiff("d", holdm0030, recert_end_dt, vbSunday) + 1
+                    If DateDiff("d", holdm0030, holdM0090date, vbSunday) + 1 < recert_days - 4 Then
+                        Build_Error_Collection("M0090_INFO_COMPLETED_DT", -1, "M0090_INFO_COMPLETED_DT (" & holdM0090date & ") is not within the recertification window (" & DateAdd("d", -4, recert_end_dt) & " to " & recert_end_dt & ")", "WARNING", loc_OASIS_error_set)
+                    ElseIf DateDiff("d", holdm0030, holdM0090date, vbSunday) + 1 > recert_days Then
+                        Build_Error_Collection("M0090_INFO_COMPLETED_DT", -1, "M0090_INFO_COMPLETED_DT (" & holdM0090date & ") is not within the recertification window (" & DateAdd("d", -4, recert_end_dt) & " to " & recert_end_dt & ")", "WARNING", loc_OASIS_error_set)
                     End If
                 Else
                     Build_Error_Collection("M0090_INFO_COMPLETED_DT", -1, "The recertification date window could not be determined.  Please see your system administrator." & "  '" & datastring & "'", "FATAL", loc_OASIS_error_set)
@@ -922,31 +922,31 @@ nextfield:
 
         ' The effective date depends on the reason: M0030 for 01/02, M0032 for 03, M0090 for
         ' 04/05, and M0906 for all others. An empty hold value skips the check.
-        holdfname = "07/19/1999"
+        holdeffectivedt = "07/19/1999"
         If assess_reason = "01" Or assess_reason = "02" Then
             If Not holdm0030 = vbNullString Then
-                If DateValue(holdm0030) < DateValue(holdfname) Then
+                If DateValue(holdm0030) < DateValue(holdeffectivedt) Then
                     Build_Error_Collection("EFFECTIVE_DT", -1, "The State System may not accept an assessment with effective date prior to July 19, 1999.", "WARNING", loc_OASIS_error_set)
                 End If
             End If
 
         ElseIf assess_reason = "03" Then
             If Not holdM0032 = vbNullString Then
-                If DateValue(holdM0032) < DateValue(holdfname) Then
+                If DateValue(holdM0032) < DateValue(holdeffectivedt) Then
                     Build_Error_Collection("EFFECTIVE_DT", -1, "The State System may not accept an assessment with effective date prior to July 19, 1999.", "WARNING", loc_OASIS_error_set)
                 End If
             End If
 
         ElseIf assess_reason = "04" Or assess_reason = "05" Then
             If Not holdM0090date = vbNullString Then
-                If DateValue(holdM0090date) < DateValue(holdfname) Then
+                If DateValue(holdM0090date) < DateValue(holdeffectivedt) Then
                     Build_Error_Collection("EFFECTIVE_DT", -1, "The State System may not accept an assessment with effective date prior to July 19, 1999.", "WARNING", loc_OASIS_error_set)
                 End If
             End If
 
         Else
             If Not holdM0906 = vbNullString Then
-                If DateValue(holdM0906) < DateValue(holdfname) Then
+                If DateValue(holdM0906) < DateValue(holdeffectivedt) Then
                     Build_Error_Collection("EFFECTIVE_DT", -1, "The State System may not accept an assessment with effective date prior to July 19, 1999.", "WARNING", loc_OASIS_error_set)
                 End If
             End If

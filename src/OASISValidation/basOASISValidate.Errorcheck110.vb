@@ -17,15 +17,15 @@ Partial Module basOASISValidate
 
         Dim intx As Integer
         Dim errorcolumn As Boolean
-        Dim EditType As Boolean
+        Dim DefaultedToZero As Boolean
         Dim ProcessDataConn As Boolean
 
         Dim tmpstring As String
         Dim locstartdate As String
 
-        Dim asmt_reason, tmpstartcare As String
+        Dim asmt_reason, tempmo As String
         Dim tempdas, tempyr As String
-        Dim locdob, currentdate As String
+        Dim locdob, holdM0175 As String
         Dim lockdate As String
         Dim dateofdisch As String
         Dim tempm0032rocdate As String
@@ -33,7 +33,7 @@ Partial Module basOASISValidate
         Dim tmpx As String
         Dim CheckList As String
         Dim CheckClear As String
-        Dim SkipList As String = Nothing
+        Dim AllowedValues As String = Nothing
         Dim IsICDField As Boolean
         Dim ICD9 As String
         Dim ICD1, ICD2, ICD3, ICD4 As String
@@ -72,7 +72,7 @@ Partial Module basOASISValidate
         SepFldsICD5 = Nothing
         AssistPersonHH = Nothing
         PrimCaregiver = Nothing
-        tmpstartcare = Nothing
+        tempmo = Nothing
         tempdas = Nothing
         tempyr = Nothing
         HomeVisitDate = Nothing
@@ -80,7 +80,7 @@ Partial Module basOASISValidate
         InfoCompletedDate = Nothing
         InfoCompletedDt = Nothing
         CheckList = Nothing
-        currentdate = Nothing
+        holdM0175 = Nothing
         lockdate = Nothing
         dateofdisch = Nothing
         LocDateOASISEffective = Nothing
@@ -189,12 +189,12 @@ Partial Module basOASISValidate
         Initialize_130_Skips(asmt_reason, OASIS_vars)
 
         ' This runs as a separate pass so the M0175 flag is complete before any M0220 field is
-        ' checked in the main loop. currentdate is "1" when any M0175 item other than the _NONE
+        ' checked in the main loop. holdM0175 is "1" when any M0175 item other than the _NONE
         ' ones is checked.
         For intx = 1 To OASIS_vars.Count - 2 Step 1
             If InStr(OASIS_vars(intx).fieldname, "M0175") > 0 And InStr(OASIS_vars(intx).Location, "_NONE") <= 0 Then
                 If Trim(OASIS_vars(intx).Data) = "1" Then
-                    currentdate = "1"
+                    holdM0175 = "1"
                 End If
             End If
         Next intx
@@ -236,14 +236,14 @@ Partial Module basOASISValidate
                 Build_Error_Collection(OASIS_vars(intx).location, intx, "The length of the data is too long for this field", "ERROR", loc_OASIS_error_set, OASIS_vars(intx).Location, OASIS_vars(intx).Form_Desc)
             End If
 
-            EditType = Nothing
+            DefaultedToZero = Nothing
             ' For reasons 04 and above, a blank unknown box is treated as "0" and made required.
             ' It then goes through the non-blank checks and does not count as a missing answer.
             If Val(asmt_reason) >= 4 Then
                 If InStr(OASIS_vars(intx).fieldname, "M0150") > 0 And InStr(OASIS_vars(intx).Location, "_UNK") > 0 Then
                     ' no error if form is complete and is a discharge
                     If ResponseVal = Nothing Then
-                        EditType = True
+                        DefaultedToZero = True
                         ResponseVal = "0"
                         OASIS_vars(intx).SkipMe = Nothing
 
@@ -257,7 +257,7 @@ Partial Module basOASISValidate
             If asmt_reason = "09" Then
                 If InStr(OASIS_vars(intx).fieldname, "M0220") > 0 And (InStr(OASIS_vars(intx).Location, "_NOCHG") > 0 Or InStr(OASIS_vars(intx).Location, "_UNKNOWN") > 0) Then
                     If ResponseVal = Nothing Then
-                        EditType = True
+                        DefaultedToZero = True
                         ResponseVal = "0"
                         OASIS_vars(intx).SkipMe = Nothing
                     End If
@@ -269,21 +269,21 @@ Partial Module basOASISValidate
                 If InStr(OASIS_vars(intx).fieldname, "M0290") > 0 And InStr(OASIS_vars(intx).Location, "_UNK") > 0 Then
                     ' no error if form is complete and is a discharge
                     If ResponseVal = Nothing Then
-                        EditType = True
+                        DefaultedToZero = True
                         ResponseVal = "0"
                         OASIS_vars(intx).SkipMe = Nothing
                     End If
                 ElseIf InStr(OASIS_vars(intx).fieldname, "M0350") > 0 And InStr(OASIS_vars(intx).Location, "_UNK") > 0 Then
                     ' no error if form is complete and is a discharge
                     If ResponseVal = Nothing Then
-                        EditType = True
+                        DefaultedToZero = True
                         ResponseVal = "0"
                         OASIS_vars(intx).SkipMe = Nothing
                     End If
                 ElseIf InStr(OASIS_vars(intx).fieldname, "M0380") > 0 And InStr(OASIS_vars(intx).Location, "_UNK") > 0 Then
                     ' no error if form is complete and is a discharge
                     If ResponseVal = Nothing Then
-                        EditType = True
+                        DefaultedToZero = True
                         ResponseVal = "0"
                         OASIS_vars(intx).SkipMe = Nothing
                     End If
@@ -438,8 +438,8 @@ Partial Module basOASISValidate
                 End If
 
                 If InStr(OASIS_vars(intx).fieldname, "M0220") > 0 And InStr(OASIS_vars(intx).Location, "_NOCHG") > 0 Then
-                    ' currentdate is the M0175 flag from the first pass, not a date.
-                    If (OASIS_vars("M0200_REG_CHG_14_DAYS").Data = "1" Or currentdate = "1") And ResponseVal = "1" Then
+                    ' holdM0175 is the flag set in the first pass.
+                    If (OASIS_vars("M0200_REG_CHG_14_DAYS").Data = "1" Or holdM0175 = "1") And ResponseVal = "1" Then
                         '01 is not valid for these fields if the change in regimen box was checked in start or resumption of care assessments.
                         Build_Error_Collection(OASIS_vars(intx).location, intx, "When M0175 inpatient discharge or M0200 change in regimen then M0220 cannot be no inpatient discharge, no change", "ERROR", loc_OASIS_error_set, OASIS_vars(intx).Location, OASIS_vars(intx).Form_Desc)
                     ElseIf OASIS_vars("M0200_REG_CHG_14_DAYS").Data = "0" And OASIS_vars("M0175_NONE_14_DAYS").Data = "1" And ResponseVal = "0" Then
@@ -536,11 +536,11 @@ Partial Module basOASISValidate
                 If Trim(OASIS_vars(intx).Fld_Type & Nothing) = "DATE" Then
                     ' Develop the current field date
 
-                    tmpstartcare = Mid(ResponseVal, 5, 2)
+                    tempmo = Mid(ResponseVal, 5, 2)
 
-                    If Trim(tmpstartcare) = Nothing Then
+                    If Trim(tempmo) = Nothing Then
                         ' Space out the two characters if they are blank
-                        tmpstartcare = Space(2)
+                        tempmo = Space(2)
                     End If
 
                     tempdas = Mid(ResponseVal, 7, 2)
@@ -552,7 +552,7 @@ Partial Module basOASISValidate
 
                     tempyr = Mid(ResponseVal, 1, 4)
 
-                    ResponseVal = tmpstartcare & "/" & tempdas & "/" & tempyr
+                    ResponseVal = tempmo & "/" & tempdas & "/" & tempyr
 
                     ' A year containing a dash (the "----" unknown form) skips the year check.
                     ' Otherwise Val drops leading zeros, so "0999" gives "999" and is rejected.
@@ -566,13 +566,13 @@ Partial Module basOASISValidate
 
                     ' If the M0066 month or day is blank then default it
                     If InStr(OASIS_vars(intx).fieldname, "M0066") > 0 And ResponseVal <> "--/--/----" Then
-                        If Trim(tmpstartcare) = Nothing And Trim(tempdas) <> Nothing Then
+                        If Trim(tempmo) = Nothing And Trim(tempdas) <> Nothing Then
                             Build_Error_Collection(OASIS_vars(intx).location, intx, "A day cannot be specified without a month for the birthdate", "ERROR", loc_OASIS_error_set, OASIS_vars(intx).Location, OASIS_vars(intx).Form_Desc)
                         End If
 
-                        If Trim(tmpstartcare) = Nothing Then
+                        If Trim(tempmo) = Nothing Then
                             Mid(ResponseVal, 1, 2) = "01"
-                            tmpstartcare = "01"
+                            tempmo = "01"
                         End If
                         If Trim(tempdas) = Nothing Then
                             Mid(ResponseVal, 4, 2) = "01"
@@ -588,7 +588,7 @@ Partial Module basOASISValidate
                     If ResponseVal <> "--/--/----" Then
                         ' The month-above-12 test rejects values even where IsDate would accept
                         ' the string. Each part must have its full width: 2, 2 and 4.
-                        If Not IsDate(ResponseVal) Or Val(Mid(ResponseVal, 1, 2)) > 12 Or Len(Trim(tmpstartcare)) <> 2 Or Len(Trim(tempdas)) <> 2 Or Len(Trim(tempyr)) <> 4 Then
+                        If Not IsDate(ResponseVal) Or Val(Mid(ResponseVal, 1, 2)) > 12 Or Len(Trim(tempmo)) <> 2 Or Len(Trim(tempdas)) <> 2 Or Len(Trim(tempyr)) <> 4 Then
                             Build_Error_Collection(OASIS_vars(intx).location, intx, "Invalid Date (" & ResponseVal & ")", "ERROR", loc_OASIS_error_set, OASIS_vars(intx).Location, OASIS_vars(intx).Form_Desc)
                         Else
                             ' Dates are remembered only when valid. An invalid or blank date
@@ -644,12 +644,12 @@ Partial Module basOASISValidate
                     ' A single-value list "1;" is widened to "0;1;" so a checkbox may also be
                     ' unchecked.
                     If (Trim(OASIS_vars(intx).FieldValue) <> "1;") Then
-                        SkipList = OASIS_vars(intx).FieldValue
+                        AllowedValues = OASIS_vars(intx).FieldValue
                     Else
-                        SkipList = "0;1;"
+                        AllowedValues = "0;1;"
                     End If
 
-                    If InStr(";" & UCase(Trim(SkipList)) & ";", ";" & ResponseVal & ";") <= 0 Then
+                    If InStr(";" & UCase(Trim(AllowedValues)) & ";", ";" & ResponseVal & ";") <= 0 Then
                         Build_Error_Collection(OASIS_vars(intx).location, intx, "The value '" & ResponseVal & "' is not allowed", "FATAL", loc_OASIS_error_set, OASIS_vars(intx).Location, OASIS_vars(intx).Form_Desc)
                     End If
                 End If
@@ -844,10 +844,10 @@ Partial Module basOASISValidate
 
                         ' Checklist code starts here
                         If InStr(CheckList, "1") <= 0 Then
-                            ' EditType is reset for every field, so the empty-checklist error is
+                            ' DefaultedToZero is reset for every field, so the empty-checklist error is
                             ' suppressed only when this last item was itself defaulted to "0"
                             ' above.
-                            If Not EditType Then
+                            If Not DefaultedToZero Then
                                 ' limit one error per checklist
                                 Build_Error_Collection(OASIS_vars(intx - Len(CheckList) + 1).location, intx - Len(CheckList) + 1, "No options in checklist selected", "ERROR", loc_OASIS_error_set, OASIS_vars(intx - Len(CheckList) + 1).Location, OASIS_vars(intx - Len(CheckList) + 1).FieldTitle)
                             End If
@@ -905,8 +905,8 @@ Partial Module basOASISValidate
         ElseIf asmt_reason = "04" Then
             ' For a recertification the window is derived from the gap returned for this patient.
             ' With a start of care of 01/01/2003 and a gap of 1: rcDate = 01/01 + 60 - 1 =
-            ' 03/01/2003, and tmp_a = 59 + 1 = 60. The accepted M0090 dates are day 56 through day
-            ' 60, counting the start date as day 1, which is 02/25/2003 to 03/01/2003. tmp_a
+            ' 03/01/2003, and windowdays = 59 + 1 = 60. The accepted M0090 dates are day 56 through day
+            ' 60, counting the start date as day 1, which is 02/25/2003 to 03/01/2003. windowdays
             ' always equals assessgap * 60.
             Dim assessgap As Integer
             ' The window is only computed when checks across assessments are requested, both dates
@@ -920,10 +920,10 @@ Partial Module basOASISValidate
                     Dim rcDate As Object
                     rcDate = DateAdd("d", (assessgap * 60), locstartdate)
                     rcDate = DateAdd("d", -1, rcDate)  ' subtract one day from the last calculation
-                    Dim tmp_a As Integer = DateDiff("d", locstartdate, rcDate) + 1
-                    If DateDiff("d", locstartdate, InfoCompletedDate) + 1 < tmp_a - 4 Then
+                    Dim windowdays As Integer = DateDiff("d", locstartdate, rcDate) + 1
+                    If DateDiff("d", locstartdate, InfoCompletedDate) + 1 < windowdays - 4 Then
                         Build_Error_Collection("M0090_INFO_COMPLETED_DT", -1, "M0090_INFO_COMPLETED_DT (" & InfoCompletedDate & ") is not within the recertification window (" & DateAdd("d", -4, rcDate) & " to " & rcDate & ")", "WARNING", loc_OASIS_error_set)
-                    ElseIf DateDiff("d", locstartdate, InfoCompletedDate) + 1 > tmp_a Then
+                    ElseIf DateDiff("d", locstartdate, InfoCompletedDate) + 1 > windowdays Then
                         Build_Error_Collection("M0090_INFO_COMPLETED_DT", -1, "M0090_INFO_COMPLETED_DT (" & InfoCompletedDate & ") is not within the recertification window (" & DateAdd("d", -4, rcDate) & " to " & rcDate & ")", "WARNING", loc_OASIS_error_set)
                     End If
                 Else

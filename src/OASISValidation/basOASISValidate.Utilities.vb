@@ -17,12 +17,12 @@ Partial Module basOASISValidate
         asofdy = DatePart(DateInterval.Day, AsOf)
         InMonth = DatePart(DateInterval.Month, Birthdate)
 
-        Dim dtdtm As Int32
+        Dim MonthsDiff As Int32
         Dim MNTH As Int32
         MNTH = DatePart(DateInterval.Month, AsOf)
-        dtdtm = DateDiff(DateInterval.Month, Birthdate, AsOf)
+        MonthsDiff = DateDiff(DateInterval.Month, Birthdate, AsOf)
 
-        Ages = dtdtm / 12
+        Ages = MonthsDiff / 12
 
         InYear = Math.Floor(Ages)
 

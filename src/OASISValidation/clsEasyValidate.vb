@@ -66,7 +66,7 @@ Public Class clsEasyValidate
 
             Dim i As Integer
             Dim errorcollection_104 As Collection = Nothing
-            Dim PDGMBEGDT As String
+            Dim CurrentVersionCd1 As String
             Dim DictConnStr As String
             Dim ICD9ConnStr As String = vbNullString
             Dim CurrentEffDate As String
@@ -159,41 +159,41 @@ Public Class clsEasyValidate
                         Select Case VersionNumber
                             Case Version_104
                                 CurrentDictType = "104"
-                                PDGMBEGDT = "B1-1098"
+                                CurrentVersionCd1 = "B1-1098"
                                 CurrentEffDate = Version_104
                             Case Version_110
                                 ' Versions 1.10 and 1.20 share the "120" dictionary file and the
-                                ' same PDGMBEGDT, but each keeps its own effective date. Both are
+                                ' same CurrentVersionCd1, but each keeps its own effective date. Both are
                                 ' checked by Errorcheck_110_OASIS.
                                 CurrentDictType = "120"
-                                PDGMBEGDT = "B1-0800"
+                                CurrentVersionCd1 = "B1-0800"
                                 CurrentEffDate = Version_110
                             Case Version_120
                                 CurrentDictType = "120"
-                                PDGMBEGDT = "B1-0800"
+                                CurrentVersionCd1 = "B1-0800"
                                 CurrentEffDate = Version_120
                             Case Version_130
                                 CurrentDictType = "130"
-                                PDGMBEGDT = "B1-1202"
+                                CurrentVersionCd1 = "B1-1202"
                                 CurrentEffDate = Version_130
                             Case Version_140
                                 CurrentDictType = "140"
-                                PDGMBEGDT = "B1-1202"
+                                CurrentVersionCd1 = "B1-1202"
                                 CurrentEffDate = Version_140
                             Case Version_150
                                 CurrentDictType = "150"
-                                PDGMBEGDT = "B1-1202"
+                                CurrentVersionCd1 = "B1-1202"
                                 CurrentEffDate = Version_150
                             Case Version_160
                                 CurrentDictType = "160"
-                                PDGMBEGDT = "B1-0108"
+                                CurrentVersionCd1 = "B1-0108"
                                 CurrentEffDate = Version_160
                             Case Version_200
                                 ' Version 2.00 reads HHADICT.MDB, the same file used for header
                                 ' and trailer records: QualifyPath(DictionaryPath) & "HHA" &
                                 ' "DICT.MDB".
                                 CurrentDictType = "HHA"
-                                PDGMBEGDT = "C-072009"
+                                CurrentVersionCd1 = "C-072009"
                                 CurrentEffDate = Version_200
                         End Select
                         'Exclude this if you are not using a ICD9 Match Check
@@ -213,20 +213,20 @@ Public Class clsEasyValidate
                         ' ICD9mdbpath was replaced with the startup folder above when it was
                         ' empty, so this argument is True here and the ICD9 connection string is
                         ' passed for every assessment line.
-                        Errorcheck_104_OASIS(DataString, errorcollection_104, False, False, Nothing, PDGMBEGDT, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                        Errorcheck_104_OASIS(DataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                     ElseIf VersionNumber = Version_110 Or VersionNumber = Version_120 Then
-                        Errorcheck_110_OASIS(DataString, errorcollection_104, False, False, Nothing, PDGMBEGDT, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                        Errorcheck_110_OASIS(DataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                     ElseIf VersionNumber = Version_130 Then
-                        Errorcheck_130_OASIS(DataString, errorcollection_104, False, False, Nothing, PDGMBEGDT, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                        Errorcheck_130_OASIS(DataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                     ElseIf VersionNumber = Version_140 Then
-                        Errorcheck_140_OASIS(DataString, errorcollection_104, False, False, Nothing, PDGMBEGDT, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                        Errorcheck_140_OASIS(DataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                     ElseIf VersionNumber = Version_150 Then
-                        Errorcheck_150_OASIS(DataString, errorcollection_104, False, False, Nothing, PDGMBEGDT, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                        Errorcheck_150_OASIS(DataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                     ElseIf VersionNumber = Version_160 Then
-                        Errorcheck_160_OASIS(DataString, errorcollection_104, False, False, Nothing, PDGMBEGDT, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                        Errorcheck_160_OASIS(DataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                     ElseIf VersionNumber = Version_200 Then
                         ' Only this checker takes OASISChecklistVars as an extra argument.
-                        Errorcheck_200_OASIS(DataString, errorcollection_104, False, False, Nothing, PDGMBEGDT, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing, OASISChecklistVars)
+                        Errorcheck_200_OASIS(DataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing, OASISChecklistVars)
                     End If
                 End If
                 If errorcollection_104.Count > 0 Then
@@ -274,7 +274,7 @@ ErrorHandler:
                                                         ByVal ExcludeM0160 As Boolean, _
                                                         ByRef error_count As Integer, _
                                                         ByRef error_description() As String, _
-                                                        ByRef error_StrDup() As String, _
+                                                        ByRef error_varname() As String, _
                                                         ByRef error_type() As String, _
                                                         ByRef error_file_line_number() As Integer, _
                                                         ByVal ignore_extra_data As Boolean) As Boolean
@@ -282,7 +282,7 @@ ErrorHandler:
             ' Sets the instance-wide flag before delegating, and the flag keeps this value for
             ' later calls on the same instance.
             IgnoreExtraData = ignore_extra_data
-            Return ErrorCheck_Oasis_File(Input_Data_File, ICD9mdbpath, DictionaryPath, ExcludeM0160, error_count, error_description, error_StrDup, error_type, error_file_line_number)
+            Return ErrorCheck_Oasis_File(Input_Data_File, ICD9mdbpath, DictionaryPath, ExcludeM0160, error_count, error_description, error_varname, error_type, error_file_line_number)
 
         End Function
 
@@ -294,7 +294,7 @@ ErrorHandler:
                                                         ByVal ExcludeM0160 As Boolean, _
                                                         ByRef error_count As Integer, _
                                                         ByRef error_description() As String, _
-                                                        ByRef error_StrDup() As String, _
+                                                        ByRef error_varname() As String, _
                                                         ByRef error_type() As String, _
                                                         ByRef error_file_line_number() As Integer) As Boolean
 
@@ -312,7 +312,7 @@ ErrorHandler:
 
             Dim i As Integer
             Dim errorcollection_104 As Collection = Nothing
-            Dim PDGMBEGDT As String
+            Dim CurrentVersionCd1 As String
             Dim DictConnStr As String
             Dim ICD9ConnStr As String = vbNullString
             Dim CurrentEffDate As String
@@ -382,35 +382,35 @@ ErrorHandler:
                         Select Case VersionNumber
                             Case Version_104
                                 CurrentDictType = "104"
-                                PDGMBEGDT = "B1-1098"
+                                CurrentVersionCd1 = "B1-1098"
                                 CurrentEffDate = Version_104
                             Case Version_110
                                 CurrentDictType = "120"
-                                PDGMBEGDT = "B1-0800"
+                                CurrentVersionCd1 = "B1-0800"
                                 CurrentEffDate = Version_110
                             Case Version_120
                                 CurrentDictType = "120"
-                                PDGMBEGDT = "B1-0800"
+                                CurrentVersionCd1 = "B1-0800"
                                 CurrentEffDate = Version_120
                             Case Version_130
                                 CurrentDictType = "130"
-                                PDGMBEGDT = "B1-1202"
+                                CurrentVersionCd1 = "B1-1202"
                                 CurrentEffDate = Version_130
                             Case Version_140
                                 CurrentDictType = "140"
-                                PDGMBEGDT = "B1-1202"
+                                CurrentVersionCd1 = "B1-1202"
                                 CurrentEffDate = Version_140
                             Case Version_150
                                 CurrentDictType = "150"
-                                PDGMBEGDT = "B1-1202"
+                                CurrentVersionCd1 = "B1-1202"
                                 CurrentEffDate = Version_150
                             Case Version_160
                                 CurrentDictType = "160"
-                                PDGMBEGDT = "B1-0108"
+                                CurrentVersionCd1 = "B1-0108"
                                 CurrentEffDate = Version_160
                             Case Version_200
                                 CurrentDictType = "HHA"
-                                PDGMBEGDT = "C-072009"
+                                CurrentVersionCd1 = "C-072009"
                                 CurrentEffDate = Version_200
                         End Select
                         'Exclude this if you are not using a ICD9 Match Check
@@ -423,19 +423,19 @@ ErrorHandler:
                     End If
 
                     If VersionNumber = Version_104 Then
-                        Errorcheck_104_OASIS(DataString, errorcollection_104, False, False, Nothing, PDGMBEGDT, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                        Errorcheck_104_OASIS(DataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                     ElseIf VersionNumber = Version_110 Or VersionNumber = Version_120 Then
-                        Errorcheck_110_OASIS(DataString, errorcollection_104, False, False, Nothing, PDGMBEGDT, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                        Errorcheck_110_OASIS(DataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                     ElseIf VersionNumber = Version_130 Then
-                        Errorcheck_130_OASIS(DataString, errorcollection_104, False, False, Nothing, PDGMBEGDT, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                        Errorcheck_130_OASIS(DataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                     ElseIf VersionNumber = Version_140 Then
-                        Errorcheck_140_OASIS(DataString, errorcollection_104, False, False, Nothing, PDGMBEGDT, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                        Errorcheck_140_OASIS(DataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                     ElseIf VersionNumber = Version_150 Then
-                        Errorcheck_150_OASIS(DataString, errorcollection_104, False, False, Nothing, PDGMBEGDT, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                        Errorcheck_150_OASIS(DataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                     ElseIf VersionNumber = Version_160 Then
-                        Errorcheck_160_OASIS(DataString, errorcollection_104, False, False, Nothing, PDGMBEGDT, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                        Errorcheck_160_OASIS(DataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                     ElseIf VersionNumber = Version_200 Then
-                        Errorcheck_200_OASIS(DataString, errorcollection_104, False, False, Nothing, PDGMBEGDT, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing, OASISChecklistVars)
+                        Errorcheck_200_OASIS(DataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing, OASISChecklistVars)
                     End If
                 End If
 
@@ -443,8 +443,8 @@ ErrorHandler:
                 For i = 1 To errorcollection_104.Count
                     ReDim Preserve error_description(error_count + i)
                     error_description(error_count + i) = errorcollection_104.Item(i).errorstring
-                    ReDim Preserve error_StrDup(error_count + i)
-                    error_StrDup(error_count + i) = errorcollection_104.Item(i).errorvarname
+                    ReDim Preserve error_varname(error_count + i)
+                    error_varname(error_count + i) = errorcollection_104.Item(i).errorvarname
                     ReDim Preserve error_type(error_count + i)
                     error_type(error_count + i) = errorcollection_104.Item(i).errortype
                     ReDim Preserve error_file_line_number(error_count + i)
@@ -481,14 +481,14 @@ ErrorHandler:
                                                     ByVal ExcludeM0160 As Boolean, _
                                                     ByRef error_count As Integer, _
                                                     ByRef error_description() As String, _
-                                                    ByRef error_StrDup() As String, _
+                                                    ByRef error_varname() As String, _
                                       ByRef error_type() As String, _
                                                         ByVal ignore_extra_data As Boolean) As Boolean
 
             ' Sets the instance-wide flag before delegating, and the flag keeps this value for
             ' later calls on the same instance.
             IgnoreExtraData = ignore_extra_data
-            Return ErrorCheck_Oasis(OASISDataString, icd9mdbpath, DictionaryPath, ExcludeM0160, error_count, error_description, error_StrDup, error_type)
+            Return ErrorCheck_Oasis(OASISDataString, icd9mdbpath, DictionaryPath, ExcludeM0160, error_count, error_description, error_varname, error_type)
         End Function
 
         Public Function ErrorCheck_Oasis(ByVal OASISDataString As String, _
@@ -497,12 +497,12 @@ ErrorHandler:
                                          ByVal ExcludeM0160 As Boolean, _
                                          ByRef error_count As Integer, _
                                          ByRef error_description() As String, _
-                                         ByRef error_StrDup() As String, _
+                                         ByRef error_varname() As String, _
                                          ByRef error_type() As String) As Boolean
 
             On Error GoTo ErrorHandler
             Dim errorcollection_104 As New Collection
-            Dim PDGMBEGDT As String
+            Dim CurrentVersionCd1 As String
             Dim DictConnStr As String
             Dim ICD9ConnStr As String = vbNullString
             Dim CurrentEffDate As String
@@ -563,54 +563,54 @@ ErrorHandler:
                 Select Case VersionNumber
                     Case Version_104
                         CurrentDictType = "104"
-                        PDGMBEGDT = "B1-1098"
+                        CurrentVersionCd1 = "B1-1098"
                         CurrentEffDate = Version_104
                     Case Version_110
                         CurrentDictType = "120"
-                        PDGMBEGDT = "B1-0800"
+                        CurrentVersionCd1 = "B1-0800"
                         CurrentEffDate = Version_110
                     Case Version_120
                         CurrentDictType = "120"
-                        PDGMBEGDT = "B1-0800"
+                        CurrentVersionCd1 = "B1-0800"
                         CurrentEffDate = Version_120
                     Case Version_130
                         CurrentDictType = "130"
-                        PDGMBEGDT = "B1-1202"
+                        CurrentVersionCd1 = "B1-1202"
                         CurrentEffDate = Version_130
                     Case Version_140
                         CurrentDictType = "140"
-                        PDGMBEGDT = "B1-1202"
+                        CurrentVersionCd1 = "B1-1202"
                         CurrentEffDate = Version_140
                     Case Version_150
                         CurrentDictType = "150"
-                        PDGMBEGDT = "B1-1202"
+                        CurrentVersionCd1 = "B1-1202"
                         CurrentEffDate = Version_150
                     Case Version_160
                         CurrentDictType = "160"
-                        PDGMBEGDT = "B1-0108"
+                        CurrentVersionCd1 = "B1-0108"
                         CurrentEffDate = Version_160
                     Case Version_200
                         CurrentDictType = "HHA"
-                        PDGMBEGDT = "C-072009"
+                        CurrentVersionCd1 = "C-072009"
                         CurrentEffDate = Version_200
                 End Select
                 SetDLLDataConnVars(QualifyPath(DictionaryPath) & CurrentDictType & "DICT.MDB", QualifyPath(icd9mdbpath) & "ICD9.MDB", DictConnStr, ICD9ConnStr)
                 Build_OASIS_Vars(DictConnStr, CurrentEffDate, OASISVars, OASISChecklistVars)
 
                 If VersionNumber = Version_104 Then
-                    Errorcheck_104_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, PDGMBEGDT, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                    Errorcheck_104_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                 ElseIf VersionNumber = Version_110 Or VersionNumber = Version_120 Then
-                    Errorcheck_110_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, PDGMBEGDT, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                    Errorcheck_110_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                 ElseIf VersionNumber = Version_130 Then
-                    Errorcheck_130_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, PDGMBEGDT, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                    Errorcheck_130_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                 ElseIf VersionNumber = Version_140 Then
-                    Errorcheck_140_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, PDGMBEGDT, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                    Errorcheck_140_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                 ElseIf VersionNumber = Version_150 Then
-                    Errorcheck_150_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, PDGMBEGDT, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                    Errorcheck_150_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                 ElseIf VersionNumber = Version_160 Then
-                    Errorcheck_160_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, PDGMBEGDT, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                    Errorcheck_160_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                 ElseIf VersionNumber = Version_200 Then
-                    Errorcheck_200_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, PDGMBEGDT, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing, OASISChecklistVars)
+                    Errorcheck_200_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing, OASISChecklistVars)
                 End If
             End If
 
@@ -620,8 +620,8 @@ ErrorHandler:
                 ' no errors are found, the arrays are left as passed in.
                 ReDim Preserve error_description(i)
                 error_description(i) = errorcollection_104.Item(i).errorstring
-                ReDim Preserve error_StrDup(i)
-                error_StrDup(i) = errorcollection_104.Item(i).errorvarname
+                ReDim Preserve error_varname(i)
+                error_varname(i) = errorcollection_104.Item(i).errorvarname
                 ReDim Preserve error_type(i)
                 error_type(i) = errorcollection_104.Item(i).errortype
             Next
@@ -667,7 +667,7 @@ ErrorHandler:
 
             On Error GoTo ErrorHandler
             Dim errorcollection_104 As New Collection
-            Dim PDGMBEGDT As String
+            Dim CurrentVersionCd1 As String
             Dim DictConnStr As String
             Dim ICD9ConnStr As String = vbNullString
             Dim CurrentEffDate As String
@@ -734,54 +734,54 @@ ErrorHandler:
                 Select Case VersionNumber
                     Case Version_104
                         CurrentDictType = "104"
-                        PDGMBEGDT = "B1-1098"
+                        CurrentVersionCd1 = "B1-1098"
                         CurrentEffDate = Version_104
                     Case Version_110
                         CurrentDictType = "120"
-                        PDGMBEGDT = "B1-0800"
+                        CurrentVersionCd1 = "B1-0800"
                         CurrentEffDate = Version_110
                     Case Version_120
                         CurrentDictType = "120"
-                        PDGMBEGDT = "B1-0800"
+                        CurrentVersionCd1 = "B1-0800"
                         CurrentEffDate = Version_120
                     Case Version_130
                         CurrentDictType = "130"
-                        PDGMBEGDT = "B1-1202"
+                        CurrentVersionCd1 = "B1-1202"
                         CurrentEffDate = Version_130
                     Case Version_140
                         CurrentDictType = "140"
-                        PDGMBEGDT = "B1-1202"
+                        CurrentVersionCd1 = "B1-1202"
                         CurrentEffDate = Version_140
                     Case Version_150
                         CurrentDictType = "150"
-                        PDGMBEGDT = "B1-1202"
+                        CurrentVersionCd1 = "B1-1202"
                         CurrentEffDate = Version_150
                     Case Version_160
                         CurrentDictType = "160"
-                        PDGMBEGDT = "B1-0108"
+                        CurrentVersionCd1 = "B1-0108"
                         CurrentEffDate = Version_160
                     Case Version_200
                         CurrentDictType = "HHA"
-                        PDGMBEGDT = "C-072009"
+                        CurrentVersionCd1 = "C-072009"
                         CurrentEffDate = Version_200
                 End Select
                 SetDLLDataConnVars(QualifyPath(DictionaryPath) & CurrentDictType & "DICT.MDB", QualifyPath(icd9mdbpath) & "ICD9.MDB", DictConnStr, ICD9ConnStr)
                 Build_OASIS_Vars(DictConnStr, CurrentEffDate, OASISVars, OASISChecklistVars)
 
                 If VersionNumber = Version_104 Then
-                    Errorcheck_104_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, PDGMBEGDT, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                    Errorcheck_104_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                 ElseIf VersionNumber = Version_110 Or VersionNumber = Version_120 Then
-                    Errorcheck_110_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, PDGMBEGDT, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                    Errorcheck_110_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                 ElseIf VersionNumber = Version_130 Then
-                    Errorcheck_130_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, PDGMBEGDT, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                    Errorcheck_130_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                 ElseIf VersionNumber = Version_140 Then
-                    Errorcheck_140_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, PDGMBEGDT, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                    Errorcheck_140_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                 ElseIf VersionNumber = Version_150 Then
-                    Errorcheck_150_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, PDGMBEGDT, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                    Errorcheck_150_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                 ElseIf VersionNumber = Version_160 Then
-                    Errorcheck_160_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, PDGMBEGDT, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                    Errorcheck_160_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                 ElseIf VersionNumber = Version_200 Then
-                    Errorcheck_200_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, PDGMBEGDT, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing, OASISChecklistVars)
+                    Errorcheck_200_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing, OASISChecklistVars)
                 End If
             End If
             ' The report file is opened only after the checks have run. If a check raises an
