@@ -215,15 +215,13 @@ Module Transaction
 	Public Sub TransactionExecute(ByVal theconnect As String, ByVal theSQL As String)
 
 		Dim locrows As Integer
-		Dim locsql As String
 
 		Dim cs As New OleDb.OleDbConnection(theconnect)
 		Dim cmd As New OleDb.OleDbCommand
 		On Error GoTo errhandl
 
 		cmd.Connection = cs
-		locsql = theSQL
-		cmd.CommandText = locsql
+		cmd.CommandText = theSQL
 		cmd.Connection.Open()
 		locrows = cmd.ExecuteNonQuery
 		cs.Close()
@@ -240,15 +238,13 @@ errhandl:
 	Public Function MultiUserTransactionExecute(ByVal theconnect As String, ByVal theSQL As String, ByRef Errnum As Integer) As Boolean
 
 		Dim locrows As Integer
-		Dim locsql As String
 
 		Dim cs As New OleDb.OleDbConnection(theconnect)
 		Dim cmd As New OleDb.OleDbCommand
 		On Error GoTo errhandl
 
 		cmd.Connection = cs
-		locsql = theSQL
-		cmd.CommandText = locsql
+		cmd.CommandText = theSQL
 		cmd.Connection.Open()
 		locrows = cmd.ExecuteNonQuery
 		cs.Close()

@@ -223,17 +223,15 @@ Module Transaction
     End Function
 
     Public Sub TransactionExecute(ByVal theconnect As String, ByVal theSQL As String)
-        Dim theupdatestatement As Integer
-        Dim oqueryString As String
+        Dim locrows As Integer
         'New Open the connection
         Dim ObjConnection As New OleDbConnection(theconnect)
         Dim objCommand As New OleDbCommand
         On Error GoTo Error_Trap
         objCommand.Connection = ObjConnection
-        oqueryString = theSQL
-        objCommand.CommandText = oqueryString
+        objCommand.CommandText = theSQL
         objCommand.Connection.Open()
-        theupdatestatement = objCommand.ExecuteNonQuery()
+        locrows = objCommand.ExecuteNonQuery()
         ObjConnection.Dispose()
         objCommand.Dispose()
         Exit Sub
