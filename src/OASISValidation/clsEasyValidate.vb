@@ -65,7 +65,7 @@ Public Class clsEasyValidate
             End If
 
             Dim i As Integer
-            Dim errorcollection_104 As Collection = Nothing
+            Dim errorcollection As Collection = Nothing
             Dim CurrentVersionCd1 As String
             Dim DictConnStr As String
             Dim ICD9ConnStr As String = vbNullString
@@ -91,7 +91,7 @@ Public Class clsEasyValidate
                 DataString = LineInput(OASIS_INPUT_FILENUM)
 
                 'Initialize Local Variables
-                errorcollection_104 = New Collection
+                errorcollection = New Collection
                 ' LineInput strips the line terminator. Appending it again means the checkers
                 ' receive the same form of string as the single-record entry points, which append
                 ' vbNewLine too.
@@ -107,7 +107,7 @@ Public Class clsEasyValidate
                     ' HHADICT.MDB, whatever version the assessment lines carry. The set is rebuilt
                     ' for every A1 or Z1 line.
                     Build_OASIS_Header_Trailer_Set_Collection(DictConnStr, HeaderVars, True, "200")
-                    Errorcheck_OASIS_Header_Record(DataString, errorcollection_104, HeaderVars)
+                    Errorcheck_OASIS_Header_Record(DataString, errorcollection, HeaderVars)
 
                 ElseIf Mid$(DataString, 1, 2) = "Z1" Then
                     'Trailer Record
@@ -116,7 +116,7 @@ Public Class clsEasyValidate
                     ' HHADICT.MDB, whatever version the assessment lines carry. The set is rebuilt
                     ' for every Z1 line.
                     Build_OASIS_Header_Trailer_Set_Collection(DictConnStr, TrailerVars, False, "200")
-                    Errorcheck_OASIS_Trailer_Record(0, DataString, errorcollection_104, TrailerVars)
+                    Errorcheck_OASIS_Trailer_Record(0, DataString, errorcollection, TrailerVars)
 
                 ElseIf Mid$(DataString, 1, 2) = "B1" Or Mid$(DataString, 1, 2) = "X1" Then
                     Dim VersionNumber As String
@@ -213,23 +213,23 @@ Public Class clsEasyValidate
                         ' ICD9mdbpath was replaced with the startup folder above when it was
                         ' empty, so this argument is True here and the ICD9 connection string is
                         ' passed for every assessment line.
-                        Errorcheck_104_OASIS(DataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                        Errorcheck_104_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                     ElseIf VersionNumber = Version_110 Or VersionNumber = Version_120 Then
-                        Errorcheck_110_OASIS(DataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                        Errorcheck_110_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                     ElseIf VersionNumber = Version_130 Then
-                        Errorcheck_130_OASIS(DataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                        Errorcheck_130_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                     ElseIf VersionNumber = Version_140 Then
-                        Errorcheck_140_OASIS(DataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                        Errorcheck_140_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                     ElseIf VersionNumber = Version_150 Then
-                        Errorcheck_150_OASIS(DataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                        Errorcheck_150_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                     ElseIf VersionNumber = Version_160 Then
-                        Errorcheck_160_OASIS(DataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                        Errorcheck_160_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                     ElseIf VersionNumber = Version_200 Then
                         ' Only this checker takes OASISChecklistVars as an extra argument.
-                        Errorcheck_200_OASIS(DataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing, OASISChecklistVars)
+                        Errorcheck_200_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing, OASISChecklistVars)
                     End If
                 End If
-                If errorcollection_104.Count > 0 Then
+                If errorcollection.Count > 0 Then
                     ' WriteLine from the VB file functions writes each string inside double
                     ' quotes, so the report lines appear quoted, and an empty string appears as
                     ' "". Str returns " 12" for 12, and Trim drops that leading space.
@@ -237,8 +237,8 @@ Public Class clsEasyValidate
                     WriteLine(OASIS_OUTPUT_FILENUM, "")
                     ' Each collection item is read late-bound and must expose errorstring. The
                     ' array-filling entry points also read errorvarname and errortype.
-                    For i = 1 To errorcollection_104.Count
-                        WriteLine(OASIS_OUTPUT_FILENUM, Trim(errorcollection_104.Item(i).errorstring))
+                    For i = 1 To errorcollection.Count
+                        WriteLine(OASIS_OUTPUT_FILENUM, Trim(errorcollection.Item(i).errorstring))
                     Next i
                     WriteLine(OASIS_OUTPUT_FILENUM, "")
                 Else
@@ -246,15 +246,15 @@ Public Class clsEasyValidate
                     WriteLine(OASIS_OUTPUT_FILENUM, "")
                 End If
                 ' Adds up the errors across all lines for the total written at the end.
-                error_count = error_count + errorcollection_104.Count
-                errorcollection_104 = Nothing
+                error_count = error_count + errorcollection.Count
+                errorcollection = Nothing
             End While
             ' Total for every line in the file, matching the sum of the per-line entries above.
             WriteLine(OASIS_OUTPUT_FILENUM, Trim(Str(error_count)) & " errors found for the file.")
 
             FileClose(OASIS_OUTPUT_FILENUM)
             FileClose(OASIS_INPUT_FILENUM)
-            errorcollection_104 = Nothing
+            errorcollection = Nothing
 
             Return True
 
@@ -311,7 +311,7 @@ ErrorHandler:
             End If
 
             Dim i As Integer
-            Dim errorcollection_104 As Collection = Nothing
+            Dim errorcollection As Collection = Nothing
             Dim CurrentVersionCd1 As String
             Dim DictConnStr As String
             Dim ICD9ConnStr As String = vbNullString
@@ -331,7 +331,7 @@ ErrorHandler:
             While Not EOF(OASIS_INPUT_FILENUM)
 
                 'Initialize Local Variables
-                errorcollection_104 = New Collection
+                errorcollection = New Collection
                 LineCount = LineCount + 1
                 DataString = LineInput(OASIS_INPUT_FILENUM)
                 DataString = DataString & vbNewLine
@@ -341,13 +341,13 @@ ErrorHandler:
                     'Header Record
                     SetDLLDataConnVars(QualifyPath(DictionaryPath) & "HHADICT.MDB", QualifyPath(ICD9mdbpath) & "ICD9.MDB", DictConnStr, ICD9ConnStr)
                     Build_OASIS_Header_Trailer_Set_Collection(DictConnStr, HeaderVars, True, "200")
-                    Errorcheck_OASIS_Header_Record(DataString, errorcollection_104, HeaderVars)
+                    Errorcheck_OASIS_Header_Record(DataString, errorcollection, HeaderVars)
 
                 ElseIf Mid$(DataString, 1, 2) = "Z1" Then
                     'Trailer Record
                     SetDLLDataConnVars(QualifyPath(DictionaryPath) & "HHADICT.MDB", QualifyPath(ICD9mdbpath) & "ICD9.MDB", DictConnStr, ICD9ConnStr)
                     Build_OASIS_Header_Trailer_Set_Collection(DictConnStr, TrailerVars, False, "200")
-                    Errorcheck_OASIS_Trailer_Record(0, DataString, errorcollection_104, TrailerVars)
+                    Errorcheck_OASIS_Trailer_Record(0, DataString, errorcollection, TrailerVars)
 
                 ElseIf Mid$(DataString, 1, 2) = "B1" Or Mid$(DataString, 1, 2) = "X1" Then
                     Dim VersionNumber As String
@@ -423,30 +423,30 @@ ErrorHandler:
                     End If
 
                     If VersionNumber = Version_104 Then
-                        Errorcheck_104_OASIS(DataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                        Errorcheck_104_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                     ElseIf VersionNumber = Version_110 Or VersionNumber = Version_120 Then
-                        Errorcheck_110_OASIS(DataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                        Errorcheck_110_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                     ElseIf VersionNumber = Version_130 Then
-                        Errorcheck_130_OASIS(DataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                        Errorcheck_130_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                     ElseIf VersionNumber = Version_140 Then
-                        Errorcheck_140_OASIS(DataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                        Errorcheck_140_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                     ElseIf VersionNumber = Version_150 Then
-                        Errorcheck_150_OASIS(DataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                        Errorcheck_150_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                     ElseIf VersionNumber = Version_160 Then
-                        Errorcheck_160_OASIS(DataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                        Errorcheck_160_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                     ElseIf VersionNumber = Version_200 Then
-                        Errorcheck_200_OASIS(DataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing, OASISChecklistVars)
+                        Errorcheck_200_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing, OASISChecklistVars)
                     End If
                 End If
 
                 'Add 4-2006
-                For i = 1 To errorcollection_104.Count
+                For i = 1 To errorcollection.Count
                     ReDim Preserve error_description(error_count + i)
-                    error_description(error_count + i) = errorcollection_104.Item(i).errorstring
+                    error_description(error_count + i) = errorcollection.Item(i).errorstring
                     ReDim Preserve error_varname(error_count + i)
-                    error_varname(error_count + i) = errorcollection_104.Item(i).errorvarname
+                    error_varname(error_count + i) = errorcollection.Item(i).errorvarname
                     ReDim Preserve error_type(error_count + i)
-                    error_type(error_count + i) = errorcollection_104.Item(i).errortype
+                    error_type(error_count + i) = errorcollection.Item(i).errortype
                     ReDim Preserve error_file_line_number(error_count + i)
                     ' LineCount is the 1-based physical line in the input file, including lines
                     ' that were not checked.
@@ -454,8 +454,8 @@ ErrorHandler:
                 Next
 
                 'Add & Remove Items From Error Count
-                error_count = error_count + errorcollection_104.Count
-                errorcollection_104 = Nothing
+                error_count = error_count + errorcollection.Count
+                errorcollection = Nothing
                 'End of File
                 If EOF(OASIS_INPUT_FILENUM) Then Exit While
 
@@ -501,7 +501,7 @@ ErrorHandler:
                                          ByRef error_type() As String) As Boolean
 
             On Error GoTo ErrorHandler
-            Dim errorcollection_104 As New Collection
+            Dim errorcollection As New Collection
             Dim CurrentVersionCd1 As String
             Dim DictConnStr As String
             Dim ICD9ConnStr As String = vbNullString
@@ -525,12 +525,12 @@ ErrorHandler:
                 'Header Record
                 SetDLLDataConnVars(QualifyPath(DictionaryPath) & "HHADICT.MDB", QualifyPath(icd9mdbpath) & "ICD9.MDB", DictConnStr, ICD9ConnStr)
                 Build_OASIS_Header_Trailer_Set_Collection(DictConnStr, HeaderVars, True, "200")
-                Errorcheck_OASIS_Header_Record(OASISDataString, errorcollection_104, HeaderVars)
+                Errorcheck_OASIS_Header_Record(OASISDataString, errorcollection, HeaderVars)
             ElseIf Mid$(OASISDataString, 1, 2) = "Z1" Then
                 'Trailer Record
                 SetDLLDataConnVars(QualifyPath(DictionaryPath) & "HHADICT.MDB", QualifyPath(icd9mdbpath) & "ICD9.MDB", DictConnStr, ICD9ConnStr)
                 Build_OASIS_Header_Trailer_Set_Collection(DictConnStr, TrailerVars, False, "200")
-                Errorcheck_OASIS_Trailer_Record(0, OASISDataString, errorcollection_104, TrailerVars)
+                Errorcheck_OASIS_Trailer_Record(0, OASISDataString, errorcollection, TrailerVars)
             ElseIf Mid$(OASISDataString, 1, 2) = "B1" Or Mid$(OASISDataString, 1, 2) = "X1" Then
                 Dim VersionNumber As String
 
@@ -598,35 +598,35 @@ ErrorHandler:
                 Build_OASIS_Vars(DictConnStr, CurrentEffDate, OASISVars, OASISChecklistVars)
 
                 If VersionNumber = Version_104 Then
-                    Errorcheck_104_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                    Errorcheck_104_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                 ElseIf VersionNumber = Version_110 Or VersionNumber = Version_120 Then
-                    Errorcheck_110_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                    Errorcheck_110_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                 ElseIf VersionNumber = Version_130 Then
-                    Errorcheck_130_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                    Errorcheck_130_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                 ElseIf VersionNumber = Version_140 Then
-                    Errorcheck_140_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                    Errorcheck_140_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                 ElseIf VersionNumber = Version_150 Then
-                    Errorcheck_150_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                    Errorcheck_150_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                 ElseIf VersionNumber = Version_160 Then
-                    Errorcheck_160_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                    Errorcheck_160_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                 ElseIf VersionNumber = Version_200 Then
-                    Errorcheck_200_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing, OASISChecklistVars)
+                    Errorcheck_200_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing, OASISChecklistVars)
                 End If
             End If
 
-            For i = 1 To errorcollection_104.Count
+            For i = 1 To errorcollection.Count
                 ' Each array is resized to exactly 1..Count for this record, and index 0 is
                 ' unused. ReDim Preserve keeps the lower slots and cuts off any beyond Count. If
                 ' no errors are found, the arrays are left as passed in.
                 ReDim Preserve error_description(i)
-                error_description(i) = errorcollection_104.Item(i).errorstring
+                error_description(i) = errorcollection.Item(i).errorstring
                 ReDim Preserve error_varname(i)
-                error_varname(i) = errorcollection_104.Item(i).errorvarname
+                error_varname(i) = errorcollection.Item(i).errorvarname
                 ReDim Preserve error_type(i)
-                error_type(i) = errorcollection_104.Item(i).errortype
+                error_type(i) = errorcollection.Item(i).errortype
             Next
-            error_count = errorcollection_104.Count
-            errorcollection_104 = Nothing
+            error_count = errorcollection.Count
+            errorcollection = Nothing
 
             Return True
 
@@ -666,7 +666,7 @@ ErrorHandler:
 
 
             On Error GoTo ErrorHandler
-            Dim errorcollection_104 As New Collection
+            Dim errorcollection As New Collection
             Dim CurrentVersionCd1 As String
             Dim DictConnStr As String
             Dim ICD9ConnStr As String = vbNullString
@@ -692,12 +692,12 @@ ErrorHandler:
                 'Header Record
                 SetDLLDataConnVars(QualifyPath(DictionaryPath) & "HHADICT.MDB", QualifyPath(icd9mdbpath) & "ICD9.MDB", DictConnStr, ICD9ConnStr)
                 Build_OASIS_Header_Trailer_Set_Collection(DictConnStr, HeaderVars, True, "200")
-                Errorcheck_OASIS_Header_Record(OASISDataString, errorcollection_104, HeaderVars)
+                Errorcheck_OASIS_Header_Record(OASISDataString, errorcollection, HeaderVars)
             ElseIf Mid$(OASISDataString, 1, 2) = "Z1" Then
                 'Trailer Record
                 SetDLLDataConnVars(QualifyPath(DictionaryPath) & "HHADICT.MDB", QualifyPath(icd9mdbpath) & "ICD9.MDB", DictConnStr, ICD9ConnStr)
                 Build_OASIS_Header_Trailer_Set_Collection(DictConnStr, TrailerVars, False, "200")
-                Errorcheck_OASIS_Trailer_Record(0, OASISDataString, errorcollection_104, TrailerVars)
+                Errorcheck_OASIS_Trailer_Record(0, OASISDataString, errorcollection, TrailerVars)
             ElseIf Mid$(OASISDataString, 1, 2) = "B1" Or Mid$(OASISDataString, 1, 2) = "X1" Then
                 Dim VersionNumber As String
 
@@ -769,19 +769,19 @@ ErrorHandler:
                 Build_OASIS_Vars(DictConnStr, CurrentEffDate, OASISVars, OASISChecklistVars)
 
                 If VersionNumber = Version_104 Then
-                    Errorcheck_104_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                    Errorcheck_104_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                 ElseIf VersionNumber = Version_110 Or VersionNumber = Version_120 Then
-                    Errorcheck_110_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                    Errorcheck_110_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                 ElseIf VersionNumber = Version_130 Then
-                    Errorcheck_130_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                    Errorcheck_130_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                 ElseIf VersionNumber = Version_140 Then
-                    Errorcheck_140_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                    Errorcheck_140_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                 ElseIf VersionNumber = Version_150 Then
-                    Errorcheck_150_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                    Errorcheck_150_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                 ElseIf VersionNumber = Version_160 Then
-                    Errorcheck_160_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                    Errorcheck_160_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                 ElseIf VersionNumber = Version_200 Then
-                    Errorcheck_200_OASIS(OASISDataString, errorcollection_104, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing, OASISChecklistVars)
+                    Errorcheck_200_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing, OASISChecklistVars)
                 End If
             End If
             ' The report file is opened only after the checks have run. If a check raises an
@@ -789,11 +789,11 @@ ErrorHandler:
             OASIS_OUTPUT_FILENUM = FreeFile()
             FileOpen(OASIS_OUTPUT_FILENUM, OutputPathandFile, OpenMode.Output)
 
-            If errorcollection_104.Count > 0 Then
+            If errorcollection.Count > 0 Then
                 WriteLine(OASIS_OUTPUT_FILENUM, "Errors found at line " & Trim(Str(file_record_count)) & " in file " & Trim(OutputPathandFile))
                 WriteLine(OASIS_OUTPUT_FILENUM, "")
-                For i = 1 To errorcollection_104.Count
-                    WriteLine(OASIS_OUTPUT_FILENUM, Trim(errorcollection_104.Item(i).errorstring))
+                For i = 1 To errorcollection.Count
+                    WriteLine(OASIS_OUTPUT_FILENUM, Trim(errorcollection.Item(i).errorstring))
                 Next
                 WriteLine(OASIS_OUTPUT_FILENUM, "")
             Else
@@ -801,10 +801,10 @@ ErrorHandler:
                 WriteLine(OASIS_OUTPUT_FILENUM, "")
             End If
             ' This total covers only the one record passed in.
-            WriteLine(OASIS_OUTPUT_FILENUM, Trim(Str(errorcollection_104.Count)) & " errors found for the string.")
+            WriteLine(OASIS_OUTPUT_FILENUM, Trim(Str(errorcollection.Count)) & " errors found for the string.")
             FileClose(OASIS_OUTPUT_FILENUM)
 
-            errorcollection_104 = Nothing
+            errorcollection = Nothing
 
             Return True
 
