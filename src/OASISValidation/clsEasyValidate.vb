@@ -69,7 +69,7 @@ Public Class clsEasyValidate
             Dim CurrentVersionCd1 As String
             Dim DictConnStr As String
             Dim ICD9ConnStr As String = vbNullString
-            Dim CurrentEffDate As String
+            Dim CurrentVersionCd2 As String
             Dim CurrentDictType As String = vbNullString
             Dim OASIS_OUTPUT_FILENUM As Integer
             Dim OASIS_INPUT_FILENUM As Integer
@@ -160,52 +160,52 @@ Public Class clsEasyValidate
                             Case Version_104
                                 CurrentDictType = "104"
                                 CurrentVersionCd1 = "B1-1098"
-                                CurrentEffDate = Version_104
+                                CurrentVersionCd2 = Version_104
                             Case Version_110
                                 ' Versions 1.10 and 1.20 share the "120" dictionary file and the
-                                ' same CurrentVersionCd1, but each keeps its own effective date. Both are
+                                ' same CurrentVersionCd1, but each keeps its own layout version. Both are
                                 ' checked by Errorcheck_110_OASIS.
                                 CurrentDictType = "120"
                                 CurrentVersionCd1 = "B1-0800"
-                                CurrentEffDate = Version_110
+                                CurrentVersionCd2 = Version_110
                             Case Version_120
                                 CurrentDictType = "120"
                                 CurrentVersionCd1 = "B1-0800"
-                                CurrentEffDate = Version_120
+                                CurrentVersionCd2 = Version_120
                             Case Version_130
                                 CurrentDictType = "130"
                                 CurrentVersionCd1 = "B1-1202"
-                                CurrentEffDate = Version_130
+                                CurrentVersionCd2 = Version_130
                             Case Version_140
                                 CurrentDictType = "140"
                                 CurrentVersionCd1 = "B1-1202"
-                                CurrentEffDate = Version_140
+                                CurrentVersionCd2 = Version_140
                             Case Version_150
                                 CurrentDictType = "150"
                                 CurrentVersionCd1 = "B1-1202"
-                                CurrentEffDate = Version_150
+                                CurrentVersionCd2 = Version_150
                             Case Version_160
                                 CurrentDictType = "160"
                                 CurrentVersionCd1 = "B1-0108"
-                                CurrentEffDate = Version_160
+                                CurrentVersionCd2 = Version_160
                             Case Version_200
                                 ' Version 2.00 reads HHADICT.MDB, the same file used for header
                                 ' and trailer records: QualifyPath(DictionaryPath) & "HHA" &
                                 ' "DICT.MDB".
                                 CurrentDictType = "HHA"
                                 CurrentVersionCd1 = "C-072009"
-                                CurrentEffDate = Version_200
+                                CurrentVersionCd2 = Version_200
                         End Select
                         'Exclude this if you are not using a ICD9 Match Check
                         SetDLLDataConnVars(QualifyPath(DictionaryPath) & CurrentDictType & "DICT.MDB", QualifyPath(ICD9mdbpath) & "ICD9.MDB", DictConnStr, ICD9ConnStr)
 
                         ' Fills both OASISVars and OASISChecklistVars from the chosen dictionary
-                        ' and effective date. Only the 2.00 checker is given the checklist set.
-                        Build_OASIS_Vars(DictConnStr, CurrentEffDate, OASISVars, OASISChecklistVars)
+                        ' and layout version. Only the 2.00 checker is given the checklist set.
+                        Build_OASIS_Vars(DictConnStr, CurrentVersionCd2, OASISVars, OASISChecklistVars)
                         ' Reset from the dictionary file prefix back to the version string, so the
                         ' test above compares like with like. After a 1.10 line this goes from
                         ' "120" to "01.10"; a following "01.20" line then differs and rebuilds
-                        ' from the same file with its own effective date.
+                        ' from the same file with its own layout version.
                         CurrentDictType = VersionNumber & vbNullString
                     End If
 
@@ -213,20 +213,20 @@ Public Class clsEasyValidate
                         ' ICD9mdbpath was replaced with the startup folder above when it was
                         ' empty, so this argument is True here and the ICD9 connection string is
                         ' passed for every assessment line.
-                        Errorcheck_104_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                        Errorcheck_104_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentVersionCd2, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                     ElseIf VersionNumber = Version_110 Or VersionNumber = Version_120 Then
-                        Errorcheck_110_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                        Errorcheck_110_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentVersionCd2, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                     ElseIf VersionNumber = Version_130 Then
-                        Errorcheck_130_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                        Errorcheck_130_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentVersionCd2, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                     ElseIf VersionNumber = Version_140 Then
-                        Errorcheck_140_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                        Errorcheck_140_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentVersionCd2, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                     ElseIf VersionNumber = Version_150 Then
-                        Errorcheck_150_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                        Errorcheck_150_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentVersionCd2, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                     ElseIf VersionNumber = Version_160 Then
-                        Errorcheck_160_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                        Errorcheck_160_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentVersionCd2, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                     ElseIf VersionNumber = Version_200 Then
                         ' Only this checker takes OASISChecklistVars as an extra argument.
-                        Errorcheck_200_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing, OASISChecklistVars)
+                        Errorcheck_200_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentVersionCd2, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing, OASISChecklistVars)
                     End If
                 End If
                 If errorcollection.Count > 0 Then
@@ -315,7 +315,7 @@ ErrorHandler:
             Dim CurrentVersionCd1 As String
             Dim DictConnStr As String
             Dim ICD9ConnStr As String = vbNullString
-            Dim CurrentEffDate As String
+            Dim CurrentVersionCd2 As String
             Dim CurrentDictType As String = vbNullString
             Dim OASIS_INPUT_FILENUM As Integer
             Dim DataString As String
@@ -383,59 +383,59 @@ ErrorHandler:
                             Case Version_104
                                 CurrentDictType = "104"
                                 CurrentVersionCd1 = "B1-1098"
-                                CurrentEffDate = Version_104
+                                CurrentVersionCd2 = Version_104
                             Case Version_110
                                 CurrentDictType = "120"
                                 CurrentVersionCd1 = "B1-0800"
-                                CurrentEffDate = Version_110
+                                CurrentVersionCd2 = Version_110
                             Case Version_120
                                 CurrentDictType = "120"
                                 CurrentVersionCd1 = "B1-0800"
-                                CurrentEffDate = Version_120
+                                CurrentVersionCd2 = Version_120
                             Case Version_130
                                 CurrentDictType = "130"
                                 CurrentVersionCd1 = "B1-1202"
-                                CurrentEffDate = Version_130
+                                CurrentVersionCd2 = Version_130
                             Case Version_140
                                 CurrentDictType = "140"
                                 CurrentVersionCd1 = "B1-1202"
-                                CurrentEffDate = Version_140
+                                CurrentVersionCd2 = Version_140
                             Case Version_150
                                 CurrentDictType = "150"
                                 CurrentVersionCd1 = "B1-1202"
-                                CurrentEffDate = Version_150
+                                CurrentVersionCd2 = Version_150
                             Case Version_160
                                 CurrentDictType = "160"
                                 CurrentVersionCd1 = "B1-0108"
-                                CurrentEffDate = Version_160
+                                CurrentVersionCd2 = Version_160
                             Case Version_200
                                 CurrentDictType = "HHA"
                                 CurrentVersionCd1 = "C-072009"
-                                CurrentEffDate = Version_200
+                                CurrentVersionCd2 = Version_200
                         End Select
                         'Exclude this if you are not using a ICD9 Match Check
                         SetDLLDataConnVars(QualifyPath(DictionaryPath) & CurrentDictType & "DICT.MDB", QualifyPath(ICD9mdbpath) & "ICD9.MDB", DictConnStr, ICD9ConnStr)
 
-                        Build_OASIS_Vars(DictConnStr, CurrentEffDate, OASISVars, OASISChecklistVars)
+                        Build_OASIS_Vars(DictConnStr, CurrentVersionCd2, OASISVars, OASISChecklistVars)
                         ' Reset to the version string, so the next line's comparison uses the same
                         ' form of value.
                         CurrentDictType = VersionNumber & vbNullString
                     End If
 
                     If VersionNumber = Version_104 Then
-                        Errorcheck_104_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                        Errorcheck_104_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentVersionCd2, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                     ElseIf VersionNumber = Version_110 Or VersionNumber = Version_120 Then
-                        Errorcheck_110_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                        Errorcheck_110_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentVersionCd2, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                     ElseIf VersionNumber = Version_130 Then
-                        Errorcheck_130_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                        Errorcheck_130_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentVersionCd2, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                     ElseIf VersionNumber = Version_140 Then
-                        Errorcheck_140_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                        Errorcheck_140_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentVersionCd2, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                     ElseIf VersionNumber = Version_150 Then
-                        Errorcheck_150_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                        Errorcheck_150_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentVersionCd2, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                     ElseIf VersionNumber = Version_160 Then
-                        Errorcheck_160_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                        Errorcheck_160_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentVersionCd2, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                     ElseIf VersionNumber = Version_200 Then
-                        Errorcheck_200_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing, OASISChecklistVars)
+                        Errorcheck_200_OASIS(DataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentVersionCd2, IIf(ICD9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing, OASISChecklistVars)
                     End If
                 End If
 
@@ -505,7 +505,7 @@ ErrorHandler:
             Dim CurrentVersionCd1 As String
             Dim DictConnStr As String
             Dim ICD9ConnStr As String = vbNullString
-            Dim CurrentEffDate As String
+            Dim CurrentVersionCd2 As String
             Dim CurrentDictType As String = vbNullString
             Dim i As Integer
 
@@ -564,53 +564,53 @@ ErrorHandler:
                     Case Version_104
                         CurrentDictType = "104"
                         CurrentVersionCd1 = "B1-1098"
-                        CurrentEffDate = Version_104
+                        CurrentVersionCd2 = Version_104
                     Case Version_110
                         CurrentDictType = "120"
                         CurrentVersionCd1 = "B1-0800"
-                        CurrentEffDate = Version_110
+                        CurrentVersionCd2 = Version_110
                     Case Version_120
                         CurrentDictType = "120"
                         CurrentVersionCd1 = "B1-0800"
-                        CurrentEffDate = Version_120
+                        CurrentVersionCd2 = Version_120
                     Case Version_130
                         CurrentDictType = "130"
                         CurrentVersionCd1 = "B1-1202"
-                        CurrentEffDate = Version_130
+                        CurrentVersionCd2 = Version_130
                     Case Version_140
                         CurrentDictType = "140"
                         CurrentVersionCd1 = "B1-1202"
-                        CurrentEffDate = Version_140
+                        CurrentVersionCd2 = Version_140
                     Case Version_150
                         CurrentDictType = "150"
                         CurrentVersionCd1 = "B1-1202"
-                        CurrentEffDate = Version_150
+                        CurrentVersionCd2 = Version_150
                     Case Version_160
                         CurrentDictType = "160"
                         CurrentVersionCd1 = "B1-0108"
-                        CurrentEffDate = Version_160
+                        CurrentVersionCd2 = Version_160
                     Case Version_200
                         CurrentDictType = "HHA"
                         CurrentVersionCd1 = "C-072009"
-                        CurrentEffDate = Version_200
+                        CurrentVersionCd2 = Version_200
                 End Select
                 SetDLLDataConnVars(QualifyPath(DictionaryPath) & CurrentDictType & "DICT.MDB", QualifyPath(icd9mdbpath) & "ICD9.MDB", DictConnStr, ICD9ConnStr)
-                Build_OASIS_Vars(DictConnStr, CurrentEffDate, OASISVars, OASISChecklistVars)
+                Build_OASIS_Vars(DictConnStr, CurrentVersionCd2, OASISVars, OASISChecklistVars)
 
                 If VersionNumber = Version_104 Then
-                    Errorcheck_104_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                    Errorcheck_104_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentVersionCd2, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                 ElseIf VersionNumber = Version_110 Or VersionNumber = Version_120 Then
-                    Errorcheck_110_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                    Errorcheck_110_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentVersionCd2, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                 ElseIf VersionNumber = Version_130 Then
-                    Errorcheck_130_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                    Errorcheck_130_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentVersionCd2, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                 ElseIf VersionNumber = Version_140 Then
-                    Errorcheck_140_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                    Errorcheck_140_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentVersionCd2, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                 ElseIf VersionNumber = Version_150 Then
-                    Errorcheck_150_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                    Errorcheck_150_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentVersionCd2, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                 ElseIf VersionNumber = Version_160 Then
-                    Errorcheck_160_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                    Errorcheck_160_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentVersionCd2, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                 ElseIf VersionNumber = Version_200 Then
-                    Errorcheck_200_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing, OASISChecklistVars)
+                    Errorcheck_200_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentVersionCd2, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing, OASISChecklistVars)
                 End If
             End If
 
@@ -670,7 +670,7 @@ ErrorHandler:
             Dim CurrentVersionCd1 As String
             Dim DictConnStr As String
             Dim ICD9ConnStr As String = vbNullString
-            Dim CurrentEffDate As String
+            Dim CurrentVersionCd2 As String
             Dim CurrentDictType As String = vbNullString
             Dim i As Integer
             Dim file_record_count As Integer
@@ -735,53 +735,53 @@ ErrorHandler:
                     Case Version_104
                         CurrentDictType = "104"
                         CurrentVersionCd1 = "B1-1098"
-                        CurrentEffDate = Version_104
+                        CurrentVersionCd2 = Version_104
                     Case Version_110
                         CurrentDictType = "120"
                         CurrentVersionCd1 = "B1-0800"
-                        CurrentEffDate = Version_110
+                        CurrentVersionCd2 = Version_110
                     Case Version_120
                         CurrentDictType = "120"
                         CurrentVersionCd1 = "B1-0800"
-                        CurrentEffDate = Version_120
+                        CurrentVersionCd2 = Version_120
                     Case Version_130
                         CurrentDictType = "130"
                         CurrentVersionCd1 = "B1-1202"
-                        CurrentEffDate = Version_130
+                        CurrentVersionCd2 = Version_130
                     Case Version_140
                         CurrentDictType = "140"
                         CurrentVersionCd1 = "B1-1202"
-                        CurrentEffDate = Version_140
+                        CurrentVersionCd2 = Version_140
                     Case Version_150
                         CurrentDictType = "150"
                         CurrentVersionCd1 = "B1-1202"
-                        CurrentEffDate = Version_150
+                        CurrentVersionCd2 = Version_150
                     Case Version_160
                         CurrentDictType = "160"
                         CurrentVersionCd1 = "B1-0108"
-                        CurrentEffDate = Version_160
+                        CurrentVersionCd2 = Version_160
                     Case Version_200
                         CurrentDictType = "HHA"
                         CurrentVersionCd1 = "C-072009"
-                        CurrentEffDate = Version_200
+                        CurrentVersionCd2 = Version_200
                 End Select
                 SetDLLDataConnVars(QualifyPath(DictionaryPath) & CurrentDictType & "DICT.MDB", QualifyPath(icd9mdbpath) & "ICD9.MDB", DictConnStr, ICD9ConnStr)
-                Build_OASIS_Vars(DictConnStr, CurrentEffDate, OASISVars, OASISChecklistVars)
+                Build_OASIS_Vars(DictConnStr, CurrentVersionCd2, OASISVars, OASISChecklistVars)
 
                 If VersionNumber = Version_104 Then
-                    Errorcheck_104_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                    Errorcheck_104_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentVersionCd2, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                 ElseIf VersionNumber = Version_110 Or VersionNumber = Version_120 Then
-                    Errorcheck_110_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                    Errorcheck_110_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentVersionCd2, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                 ElseIf VersionNumber = Version_130 Then
-                    Errorcheck_130_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                    Errorcheck_130_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentVersionCd2, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                 ElseIf VersionNumber = Version_140 Then
-                    Errorcheck_140_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                    Errorcheck_140_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentVersionCd2, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                 ElseIf VersionNumber = Version_150 Then
-                    Errorcheck_150_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                    Errorcheck_150_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentVersionCd2, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                 ElseIf VersionNumber = Version_160 Then
-                    Errorcheck_160_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
+                    Errorcheck_160_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentVersionCd2, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing)
                 ElseIf VersionNumber = Version_200 Then
-                    Errorcheck_200_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentEffDate, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing, OASISChecklistVars)
+                    Errorcheck_200_OASIS(OASISDataString, errorcollection, False, False, Nothing, CurrentVersionCd1, CurrentVersionCd2, IIf(icd9mdbpath = vbNullString, False, True), False, ExcludeM0160, OASISVars, False, IgnoreExtraData, ICD9ConnStr, Nothing, Nothing, Nothing, OASISChecklistVars)
                 End If
             End If
             ' The report file is opened only after the checks have run. If a check raises an
